@@ -1,0 +1,43 @@
+namespace PrtSystemInput
+{
+    using System;
+    public class HTTPRequest
+    {
+        public void SetupRequest(string http_input_stream){
+            string[] stringArray1, stringArray2;
+            bool fValue;
+            string outKey, outValue;
+            stringArray1 = http_input_stream.Split('&');
+            stringArray2 = http_input_stream.Split('=');
+
+            fValue = false;
+            outKey = "";
+            outValue = "";
+
+
+            foreach(string s in stringArray1){
+                fValue = false;
+                stringArray2 = s.Split('=');
+                // Pieces alternate key then value: "a=1=b=2" gives a→1 and b→2, and a pair without
+                // '=' adds nothing.
+                foreach(string s2 in stringArray2){
+                    if(!fValue){
+                        outKey = s2.Trim();
+                        fValue = true;
+                    }else{
+                        fValue = false;
+                        // A repeated key keeps every value instead of replacing the earlier one.
+                        request_nvp.Add(outKey, s2.ToString());
+                    }
+                }
+            }
+        }
+
+        public string Form(string s_variable){
+            // An unknown name gives null, and a repeated name gives its values joined by commas.
+            return(request_nvp[s_variable]);
+        }
+
+        private System.Collections.Specialized.NameValueCollection request_nvp = new System.Collections.Specialized.NameValueCollection();
+    }
+}
