@@ -1,0 +1,1 @@
+<%@ Application Language="C#" Inherits="TalveNix.WebPages.Mobile.Global" %>
