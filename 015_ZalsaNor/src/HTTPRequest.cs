@@ -30,7 +30,7 @@ namespace ZalsaNor {
 					use_param_name = false;
 					// Add keeps repeated names, and the indexer returns their values joined with
 					// commas.
-					request_nvp.Add (param_name, p_value.ToString ());
+					request_nvp.Add (param_name, System.Net.WebUtility.UrlDecode (p_value.ToString ()));
 				}
 			}
 		}

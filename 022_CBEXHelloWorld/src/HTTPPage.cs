@@ -27,7 +27,7 @@ namespace CB_EX_HelloWorld
 			Response.Advise("lblMessage_lbl", lblMessage_lbl);
 
 			// Dynamically load and run CB script        
-			string sdll = System.IO.Path.GetDirectoryName((System.Reflection.Assembly.GetExecutingAssembly().GetName()).CodeBase) + @"\HelloWorld_CB.dll";
+			string sdll = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) + @"\HelloWorld_CB.dll";
 			// Loads the module from the same directory as this assembly; a missing file throws
 			// here.
 			System.Reflection.Assembly MyAssembly = System.Reflection.Assembly.LoadFrom (sdll);

@@ -29,9 +29,9 @@ namespace CB_EX_signup {
 			lblMessage.ControlText = "";
 			Response.Advise("lblMessage_lbl", lblMessage);
 
-			// The folder comes from this assembly's CodeBase, so Signup_CB.dll must be deployed
+			// The folder comes from this assembly's Location, so Signup_CB.dll must be deployed
 			// next to it.
-			string inputAssemblyName = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
+			string inputAssemblyName = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
 			string otherAssemblyPath = inputAssemblyName + @"\Signup_CB.dll";
 			// The library is loaded and its type resolved on every render. A missing file or type
 			// name throws here, before any HTML is written.

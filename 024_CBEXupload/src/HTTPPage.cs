@@ -32,9 +32,8 @@ namespace CB_EX_upload
 			Controls.HtmlControl lblSubmit_lbl = new Controls.HtmlControl();
 			lblSubmit_lbl.ControlText = "";
 			Response.Advise("lblSubmit_lbl", lblSubmit_lbl);
-			// CodeBase is a URI, so the directory keeps its scheme prefix; the module is expected
-			// beside this assembly.
-			string p_dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
+			// The module is expected beside this assembly.
+			string p_dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
 			string p_adr = p_dir + "\\" + "Upload_CB.dll";
 			System.Reflection.Assembly assem = System.Reflection.Assembly.LoadFrom(p_adr);
 			Type page = assem.GetType("FenriVex.PPC.WebPages.Upload_CB");

@@ -99,16 +99,15 @@ namespace pwhcomp
 
 				// IndexOf returns the position at which start decorator characters are found.
 				comparer = line_txt.IndexOf(Context.start_decorator, startAt);
+				// A start decorator with no end decorator is left as text.
+				if(comparer != -1 && line_txt.IndexOf(Context.end_decorator, comparer) == -1) comparer = -1;
 
 				// Start decorator filtering comes here.
 				if(comparer != -1){
 					// Finds the end decorator by applying beginning after start decorator
 					// and end of string 
 					position = line_txt.IndexOf(Context.end_decorator,comparer,line_txt.Length-comparer); 
-					// Compares against 1 rather than -1, so a start decorator with no end
-					// decorator is not caught here. The block then gets code_end 7 and the scan
-					// goes on from there.
-					if(position != 1){
+					if(position != -1){
 						// This is new block of content with start and end determined.
 						ContentBlock CBlock;
 						CBlock.ContentType = BlockType.HadCode;
@@ -118,10 +117,10 @@ namespace pwhcomp
 						// code begins after the decorator<PWH:, so we add the offset of length 5
 						// Note: this can fail when change decorator != 5, so please take care.
 						CBlock.code_start = comparer+5;
-						// Note: This is the position just before the start decorator.
-						CBlock.end = comparer-1;
+						// Note: This is the position of the start decorator.
+						CBlock.end = comparer;
 						// End decorator is also of length => 5.
-						CBlock.code_end = position+8;
+						CBlock.code_end = position+5;
 						
 						// Put the block in queue.
 						ContentQueue.Enqueue(CBlock);
@@ -249,9 +248,8 @@ namespace pwhcomp
 					}
 
 					string ccode="";
-					// The code-behind DLL is expected beside the running assembly. CodeBase is a
-					// URI, and GetDirectoryName is applied to it as it is.
-					string lcode="string path = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase );\n";
+					// The code-behind DLL is expected beside the running assembly.
+					string lcode="string path = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location );\n";
 					lcode+="string assemblyname = path + \"\\\\%%PWH_CB_CLASS%%.dll\";\n";
 					lcode+="Assembly a = Assembly.LoadFrom(assemblyname);\n";
 					lcode+="Type page = a.GetType(\"%%PWH_NAMESPACE%%.%%PWH_CB_CLASS%%\");\n";

@@ -69,7 +69,7 @@ namespace bradara
 						// reinitializing the recByte array to accept the incoming GET requests 
 						recByte = new byte[1048576];
 					}
-					else if((contentLength > 0))
+					else if((contentLength > 0) && gotContent(contentLength, message))
 					{			
 						//creates a new clean memory stream
 						memStream = new MemoryStream();

@@ -95,9 +95,8 @@ namespace FenriVex.PPC.WebPages
 				DateTime date_time_created;
 				date_time_created = new DateTime();
 
-				// MZ_BusObjects.dll is looked up in the same directory as this assembly's
-				// CodeBase.
-				string Ex = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
+				// MZ_BusObjects.dll is looked up in the same directory as this assembly.
+				string Ex = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
 				string dllpath = Ex+ "\\MZ_BusObjects.dll";
 				System.Reflection.Assembly assembly = System.Reflection.Assembly.LoadFrom (dllpath);
 				System.Type _classtype = assembly.GetType("FenriVex.PPC.BusinessObjects.MZ_Util");

@@ -35,7 +35,7 @@ public class Upload_CB
 
 	public void Page_Load()
 	{
-		String sPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase);
+		String sPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
         String sName = sPath + "\\MZ_BusObjects.dll";
         // The business objects are bound at run time from the DLL beside this assembly, so a
         // missing DLL or type fails only here.

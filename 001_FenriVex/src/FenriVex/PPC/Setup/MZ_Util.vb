@@ -6,7 +6,7 @@ Public Class MZ_Util
     ''' Shared by every instance. The same string is the file path for the existence check and
     ''' delete, and the Data Source in the connection string, so both name one file.
     ''' </summary>
-    Private Shared db As String = "\mz_db.sdf"
+    Private Shared db As String = "\Program Files\bradara\FenriVex\mz_db.sdf"
     Public Function GetDBName() As String
         Return db
     End Function

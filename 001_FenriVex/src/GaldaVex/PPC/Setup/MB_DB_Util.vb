@@ -33,7 +33,7 @@ Public Class MB_DB_Util
     ''' <summary>
     ''' Absolute path from the device root.
     ''' </summary>
-    Private Shared db As String = "\mb_db.sdf"
+    Private Shared db As String = "\Program Files\MB_PPC\mb_db.sdf"
     Public Sub New()
     End Sub
     Public Function GetDBName() As String
