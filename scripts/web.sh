@@ -35,6 +35,7 @@ http {
       include /etc/nginx/fastcgi_params;
       fastcgi_param PATH_INFO "";
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+      fastcgi_index default.aspx;
       fastcgi_pass 127.0.0.1:9000;
     }
   }

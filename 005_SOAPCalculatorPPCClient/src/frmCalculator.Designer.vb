@@ -168,6 +168,7 @@ Partial Public Class frmCalculator
 		Me.Controls.Add(Me.txtA)
 		Me.Controls.Add(Me.Label2)
 		Me.Controls.Add(Me.Label1)
+		Me.Menu = Me.mnuMain
 		Me.Text = "Calculator"
 
 	End Sub

@@ -38,7 +38,7 @@ Public Class edit_user
 #End Region
 
     Dim method As String
-    Dim usr As BusinessObjects.MZUser
+    Dim usr As TalveNix.BusinessObjects.MMUser
     Dim uid As Integer
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -71,7 +71,7 @@ Public Class edit_user
         If Not IsPostBack Then
             BindFields()
         Else
-            usr = New BusinessObjects.MZUser(uid)
+            usr = New TalveNix.BusinessObjects.MMUser(uid)
             If method = "add" Then
                 If usr.NameIsTaken(txtUsername.Text) Then
                     sMessage = "ERROR: that username is already taken"
@@ -117,7 +117,7 @@ Public Class edit_user
         li.Value = 0
         lstRoles.Items.Add(li)
         If method = "view" Or method = "edit" Or method = "delete" Or method = "add" Then
-            usr = New BusinessObjects.MZUser(uid)
+            usr = New TalveNix.BusinessObjects.MMUser(uid)
             txtUsername.Text = usr.Username
             txtPassword.Text = usr.Password
             txtFirstName.Text = usr.FirstName

@@ -31,7 +31,7 @@ Public Class prospects
         End If
 
         Dim prospectList As ArrayList
-        Dim prospect As New BusinessObjects.Prospect
+        Dim prospect As New TalveNix.BusinessObjects.Prospect
 
         prospectList = prospect.GetProspectList
 

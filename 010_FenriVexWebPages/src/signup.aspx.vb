@@ -50,7 +50,7 @@ Public Class signup
     End Sub
 
     Private Sub cmdSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSubmit.Click
-        Dim objProspect As New BusinessObjects.Prospect
+        Dim objProspect As New TalveNix.BusinessObjects.Prospect
 
         With objProspect
             .AccountNumber = txtAccountNumber.Text

@@ -2,6 +2,7 @@ Imports System.Web.Services
 Imports FenriVex.BusinessObjects
 Imports System.Xml
 
+<WebService(Namespace:="http://tempuri.org//MZ_WS")> _
 Public Class MZ_WS
     Inherits System.Web.Services.WebService
 

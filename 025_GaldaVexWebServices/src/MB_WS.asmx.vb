@@ -6,6 +6,7 @@ Imports System.Xml
 Imports System.Data.SqlClient
 Imports System.DBNull
 
+<WebService(Namespace:="http://tempuri.org/MobileBiolgist/WebServices/MB_WS")> _
 Public Class MB_WS
     Inherits System.Web.Services.WebService
 
