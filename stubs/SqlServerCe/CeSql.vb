@@ -81,7 +81,8 @@ Namespace System.Data.SqlServerCe
         End Function
 
         ' Fills a new table of the DataSet. A datetime column holding text in the device's own date
-        ' form (the code writes dates into its SQL as text) is read as that date.
+        ' form (the code writes dates into its SQL as text) is read as that date, a bit column
+        ' holding 'True' as True.
         Friend Shared Function Fill(ByVal cmd As SqliteCommand, ByVal ds As DataSet) As Integer
             Dim table As DataTable = ds.Tables.Add()
             Using reader As SqliteDataReader = cmd.ExecuteReader()
@@ -93,8 +94,10 @@ Namespace System.Data.SqlServerCe
                     For i As Integer = 0 To reader.FieldCount - 1
                         Try
                             values(i) = reader.GetValue(i)
+                            If TypeOf values(i) Is Boolean Then values(i) = CBool(reader.GetString(i))
                         Catch ex As FormatException
                             values(i) = CDate(reader.GetString(i))
+                        Catch ex As InvalidCastException
                         End Try
                     Next
                     table.Rows.Add(values)

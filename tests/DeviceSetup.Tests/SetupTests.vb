@@ -24,7 +24,7 @@ Public Class SetupTests
 
         ' The row as the device program (019) writes it: text values, a date as text.
         FenriVex.PPC.Setup.SqlCEHelper.ExecuteCommand(util.GetStrConn(), _
-            "INSERT INTO Prospect (Id, FirstName, LastName, DataComplete, ExpDateMonth, LastUpdateDate) VALUES(-1, 'Ann', 'Lee', '1', '12', '" & #3/4/2024 1:02:03 PM# & "')")
+            "INSERT INTO Prospect (Id, FirstName, LastName, DataComplete, ExpDateMonth, LastUpdateDate) VALUES(-1, 'Ann', 'Lee', 'True', '12', '" & #3/4/2024 1:02:03 PM# & "')")
         Dim row As DataRow = FenriVex.PPC.Setup.SqlCEHelper.ExecuteDataset(util.GetStrConn(), "SELECT * FROM Prospect WHERE Id < 0").Tables(0).Rows(0)
         Assert.Equal("Ann", row("FirstName"))
         Assert.Equal(True, row("DataComplete"))
