@@ -1,0 +1,90 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports MySqlConnector
+Imports Xunit
+
+' The Orders clients' own form (012 merge replication, 021 remote data access) on the SQL CE
+' stand-in, synchronizing with the Orders database on MariaDB.
+Public Class OrdersClientTests
+
+    Private Const DBConn As String = "Server=127.0.0.1;Port=3306;Database=Orders;User ID=app;Password=app"
+
+    ' The client started for the first time: its config.xml in place, no device database yet.
+    Private Shared Function Start(ByVal client As String) As Form
+        Dim dir As String = "/Program Files/" & client
+        Directory.CreateDirectory(dir)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, client, "config.xml"), dir & "/config.xml", True)
+        For Each f As String In Directory.GetFiles(dir, "*.sdf")
+            File.Delete(f)
+        Next
+        Dim form As Form = CType(Activator.CreateInstance(Type.GetType(client & ".frmMain, " & client)), Form)
+        form.Show()
+        Return form
+    End Function
+
+    Private Shared Function Ctl(ByVal form As Form, ByVal name As String) As Control
+        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Control)
+    End Function
+
+    Private Shared Sub Click(ByVal form As Form, ByVal handler As String)
+        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function OrderIds(ByVal form As Form) As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        For Each row As DataRow In CType(CType(Ctl(form, "cboOrders"), ComboBox).DataSource, DataTable).Rows
+            ids.Add(CInt(row("Id")))
+        Next
+        Return ids
+    End Function
+
+    Private Shared Function Scalar(ByVal sql As String) As Object
+        Using conn As New MySqlConnection(DBConn), cmd As New MySqlCommand(sql, conn)
+            conn.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    <Theory>
+    <InlineData("MergeOrdersPPCClient")>
+    <InlineData("RDAOrdersPPCClient")>
+    Public Sub FirstStartShowsTheServersOrders(ByVal client As String)
+        Dim form As Form = Start(client)
+        Try
+            Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM Orders")), OrderIds(form).Count)
+            Assert.Contains(1, OrderIds(form))
+            ' The first order's items, with their products.
+            Assert.Equal(2, CType(CType(Ctl(form, "dgOrderItems"), DataGrid).DataSource, DataTable).Rows.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("MergeOrdersPPCClient")>
+    <InlineData("RDAOrdersPPCClient")>
+    Public Sub SyncSendsTheDeviceOrderAndBringsTheServersOrder(ByVal client As String)
+        Dim form As Form = Start(client)
+        Try
+            ' Add Order tab: 4 of the first product and 7 of the second.
+            CType(Ctl(form, "tabMain"), TabControl).SelectedIndex = 1
+            Ctl(form, "txtQty1").Text = "4"
+            CType(Ctl(form, "cboItem2"), ComboBox).SelectedIndex = 1
+            Ctl(form, "txtQty2").Text = "7"
+            Click(form, "cmdSubmit_Click")
+            Dim deviceId As Integer = OrderIds(form).Max()
+            Assert.True(deviceId >= 10000)
+
+            Dim serverId As Integer = CInt(Scalar("INSERT INTO Orders (OrderDate) VALUES ('2024-08-09 10:00:00'); SELECT LASTVAL(Orders_seq)"))
+            Assert.DoesNotContain(serverId, OrderIds(form))
+
+            Click(form, "mnuMainSync_Click")
+            Assert.Equal(11L, CLng(Scalar("SELECT SUM(Quantity) FROM OrderItems WHERE OrderId = " & deviceId)))
+            Assert.Contains(serverId, OrderIds(form))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+End Class
