@@ -1,6 +1,6 @@
 Namespace WinForms
 Partial Class frmLogin
-    Inherits TemplateForm.frmTemplate
+    Inherits GaldaVex.Tablet.WinForms.frmTemplate
 
     Friend WithEvents cmdLogin As System.Windows.Forms.Button
     Friend WithEvents chkLocal As System.Windows.Forms.CheckBox
