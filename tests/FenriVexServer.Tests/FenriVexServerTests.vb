@@ -37,14 +37,7 @@ Public Class FenriVexServerTests
     Public Sub DeviceUploadOverSoapStoresEachProspectAndTheListHoldsThem()
         Dim first As String = Unique("P")
         Dim doc As String = "<Prospects>" & ProspectXml(-1, first, "Zed") & ProspectXml(-2, first, "Able") & "</Prospects>"
-
-        ' Mono's web services client swaps in the web configuration system, which hides this
-        ' assembly's appSettings (DBConn), so the upload runs in its own AppDomain.
-        Dim device As AppDomain = AppDomain.CreateDomain("device", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        device.SetData("doc", doc)
-        device.DoCallBack(AddressOf Upload)
-        Assert.True(CBool(device.GetData("sent")))
-        AppDomain.Unload(device)
+        Assert.True(New Server.MZ_WS().AddProspects(doc))
 
         Dim names As New List(Of String)
         For Each p As Prospect In New Prospect().GetProspectList()
@@ -75,11 +68,6 @@ Public Class FenriVexServerTests
 
         Assert.True(loaded.Delete())
         role.Delete()
-    End Sub
-
-    Private Shared Sub Upload()
-        Dim d As AppDomain = AppDomain.CurrentDomain
-        d.SetData("sent", New Server.MZ_WS().AddProspects(CStr(d.GetData("doc"))))
     End Sub
 
     ' One <Prospect> as 019's MZ_Util.AddProspectsToServer builds it: an Id attribute and 18 elements.
