@@ -206,11 +206,13 @@ Namespace System.Data.SqlServerCe
             Using tx As MySqlTransaction = server.BeginTransaction()
                 For Each row As DataRow In rows.Rows
                     Dim names As New List(Of String)
+                    Dim values As New List(Of String)
                     Dim sets As New List(Of String)
                     Dim cmd As New MySqlCommand("", server, tx)
                     For i As Integer = 1 To rows.Columns.Count - 1
                         Dim name As String = rows.Columns(i).ColumnName
                         names.Add("`" & name & "`")
+                        values.Add("@p" & i)
                         sets.Add("`" & name & "` = @p" & i)
                         cmd.Parameters.AddWithValue("@p" & i, row(i))
                     Next
@@ -218,8 +220,7 @@ Namespace System.Data.SqlServerCe
                         cmd.CommandText = "UPDATE `" & table & "` SET " & String.Join(", ", sets) & " WHERE " & _
                             String.Join(" AND ", keys.ConvertAll(Function(k) "`" & k & "` = @p" & rows.Columns.IndexOf(k)))
                     Else
-                        cmd.CommandText = "INSERT INTO `" & table & "` (" & String.Join(", ", names) & ") VALUES (" & _
-                            String.Join(", ", names.ConvertAll(Function(n) "@p" & (names.IndexOf(n) + 1))) & ")"
+                        cmd.CommandText = "INSERT INTO `" & table & "` (" & String.Join(", ", names) & ") VALUES (" & String.Join(", ", values) & ")"
                     End If
                     cmd.ExecuteNonQuery()
                 Next
