@@ -1,23 +1,16 @@
 Imports GaldaVex.BusinessObjects
 
-''' <summary>
-''' Lists the roles, with the message edit_role sends back and links to edit_role.
-''' </summary>
+' Roles list: edit_role.aspx comes back here with ?message= after each add, edit or delete.
 Public Class roles
     Inherits System.Web.UI.Page
 
     Protected WithEvents lblMessage As System.Web.UI.WebControls.Label
-    Protected WithEvents tblRoles As System.Web.UI.WebControls.Table
+    Protected WithEvents dgRoles As System.Web.UI.WebControls.DataGrid
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         lblMessage.Text = Server.HtmlEncode(Request.QueryString("message"))
-
-        Dim r As MBRole
-        For Each r In New MBRole().GetRoleList()
-            Dim row As System.Web.UI.WebControls.TableRow = AddRow(tblRoles, r.Name, r.Description)
-            AddLink(row, "Edit", "edit_role.aspx?method=edit&rid=" & r.Id)
-            AddLink(row, "Delete", "edit_role.aspx?method=delete&rid=" & r.Id)
-        Next
+        dgRoles.DataSource = New MBRole().GetRoleList()
+        dgRoles.DataBind()
     End Sub
 
 End Class

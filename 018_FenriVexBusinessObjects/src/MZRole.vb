@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Data
 Imports System.Exception
 Imports System.Collections
-Imports TalveNix.DataAccessObjects
+Imports FenriVex.DataAccessObjects
 
 ''' <summary>
 ''' One row of the MZRole table. An Id of 0 or less marks a role not yet stored, which Save inserts.
