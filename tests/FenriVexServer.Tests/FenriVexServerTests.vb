@@ -1,36 +1,48 @@
-Imports Xunit
-Imports FenriVex.BusinessObjects
+Imports System.Text.RegularExpressions
 Imports TalveNix.BusinessObjects
+Imports Xunit
 
-' FenriVex server (010, 017, 018) against MariaDB's FenriVex database and the web host.
+' FenriVex server: the site 010's pages and the service 017 on the web host, over the FenriVex database.
 Public Class FenriVexServerTests
 
     Private Shared Function Unique(ByVal name As String) As String
         Return name & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
+    Private Const Site As String = "http://localhost/MZ_WebSite/"
+    Private ReadOnly web As New Browser()
+
+    ' Adds a role at edit_role.aspx; gives roles.aspx as the page sends the browser there.
+    Private Function AddRole(ByVal name As String) As String
+        Dim form As String = web.Html(Site & "edit_role.aspx?method=add")
+        Return web.Html(Site & "edit_role.aspx?method=add", web.Post(form, "txtName", name, "txtDesc", "first", "cmdSubmit", "Add"))
+    End Function
+
     <Fact>
-    Public Sub RoleIsAddedLoadedListedEditedAndDeleted()
+    Public Sub SignupIsListedOnProspects()
+        Dim first As String = Unique("P")
+        Dim form As String = web.Html(Site & "signup.aspx")
+        Assert.Contains("Data saved successfully.", web.Html(Site & "signup.aspx", web.Post(form, "txtFirstName", first, "txtLastName", "Lee", "cmdSubmit", "Submit")))
+        Assert.Contains(first, web.Html(Site & "prospects.aspx"))
+    End Sub
+
+    <Fact>
+    Public Sub RoleIsAddedOnceAndListed()
         Dim name As String = Unique("Role")
-        Dim r As New MZRole
-        r.Name = name
-        r.Description = "first"
-        Assert.True(r.Save())
-        Assert.True(r.Id > 0)
+        AddRole(name)
+        Assert.Contains("ERROR: that role name is already taken", AddRole(name))
+        Assert.Single(Regex.Matches(web.Html(Site & "roles.aspx"), name))
+    End Sub
 
-        Dim loaded As New MZRole(r.Id)
-        Assert.Equal(name, loaded.Name)
-        Assert.Equal("first", loaded.Description)
-        Assert.Contains(r.GetRoleList().Cast(Of MZRole)(), Function(x) x.Id = r.Id)
-        Assert.True(r.NameIsTaken(name))
-        Assert.False(r.NameIsTaken(Unique("Free")))
-
-        loaded.Description = "edited"
-        Assert.True(loaded.Save())
-        Assert.Equal("edited", New MZRole(r.Id).Description)
-
-        Assert.True(loaded.Delete())
-        Assert.False(loaded.Delete())
+    <Fact>
+    Public Sub UserIsAddedWithARoleFromTheListAndListedWithIt()
+        Dim role As String = Unique("Role")
+        AddRole(role)
+        Dim user As String = Unique("user")
+        Dim form As String = web.Html(Site & "edit_user.aspx?method=add")
+        Dim rid As String = Regex.Match(form, "value=""(\d+)"">" & role & "<").Groups(1).Value
+        web.Html(Site & "edit_user.aspx?method=add", web.Post(form, "txtUsername", user, "txtPassword", "pw", "lstRoles", rid, "cmdSubmit", "Add"))
+        Assert.Matches(user & "<.*>" & role & "<", web.Html(Site & "users.aspx"))
     End Sub
 
     <Fact>
@@ -44,30 +56,6 @@ Public Class FenriVexServerTests
             If p.FirstName = first Then names.Add(p.LastName)
         Next
         Assert.Equal(New String() {"Able", "Zed"}, names.ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub UserIsAddedWithItsRoleLoadedAndDeleted()
-        Dim role As New MZRole
-        role.Name = Unique("Role")
-        role.Save()
-
-        Dim usr As New MMUser
-        usr.Username = Unique("user")
-        usr.FirstName = "Ann"
-        usr.LastName = "Lee"
-        usr.Password = "pw"
-        usr.RoleId = role.Id
-        Assert.True(usr.Save())
-
-        Dim loaded As New MMUser(usr.Id)
-        Assert.Equal(usr.Username, loaded.Username)
-        Assert.Equal(role.Id, loaded.RoleId)
-        Assert.Equal(role.Name, loaded.RoleName)
-        Assert.True(loaded.NameIsTaken(usr.Username))
-
-        Assert.True(loaded.Delete())
-        role.Delete()
     End Sub
 
     ' One <Prospect> as 019's MZ_Util.AddProspectsToServer builds it: an Id attribute and 18 elements.

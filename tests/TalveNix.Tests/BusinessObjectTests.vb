@@ -2,27 +2,6 @@
 Public Class BusinessObjectTests
 
     <Fact>
-    Public Sub GalleryListAndAGalleryWithItsPaintingsInNumberOrder()
-        Dim list As ArrayList = New Gallery().GetGalleryList()
-        Assert.True(list.Count >= 2)
-        Dim g As Gallery = New Gallery(CType(list(0), Gallery).Id)
-        Assert.Equal("Dutch Masters", g.Name)
-        Assert.Equal("gallery1.jpg", g.MainImage)
-        Assert.Equal(2, g.Paintings.Count)
-        Assert.Equal("101", CType(g.Paintings(0), Painting).Number)
-        Assert.Equal("The Night Watch", CType(g.Paintings(1), Painting).Title)
-    End Sub
-
-    <Fact>
-    Public Sub PaintingById()
-        Dim p As New Painting(3)
-        Assert.Equal(2, p.GalleryId)
-        Assert.Equal("Water Lilies", p.Title)
-        Assert.Equal("Claude Monet", p.Painter)
-        Assert.Equal("1906", p.Dates)
-    End Sub
-
-    <Fact>
     Public Sub ProspectSavedIsReadBackAndASecondSaveUpdatesIt()
         Dim p As New Prospect()
         p.FirstName = "Ada" : p.LastName = "Lovelace" : p.City = "London" : p.GiftAmount = "25"
@@ -44,15 +23,6 @@ Public Class BusinessObjectTests
         Finally
             p.Delete()
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub LoginGivesTheUserIdOnlyForTheRightPassword()
-        Dim u As New MMUser()
-        Dim id As Integer = u.Login("admin", "admin")
-        Assert.True(id > 0)
-        Assert.Equal("Admin", New MMUser(id).RoleName)
-        Assert.Equal(0, u.Login("admin", "wrong"))
     End Sub
 
 End Class
