@@ -41,7 +41,7 @@ Public Class MZ_WS
 #End Region
 
     <WebMethod()> _
-    Public Function EchoString(ByVal strval As String) As DateTime
+    Public Function EchoString(ByVal strval As String) As <Serialization.XmlElement("MyTime", DataType:="time")> DateTime
         Return Date.Now
     End Function
 

@@ -49,7 +49,7 @@ Public Class MB_WS
     ''' Just added this temporarily to make sure the client can connect to the URL and navigate through all three pages (so they no longer have to use logon.aspx)
     ''' </summary>
     <WebMethod()> _
-    Public Function EchoString(ByVal strval As String) As DateTime
+    Public Function EchoString(ByVal strval As String) As <Serialization.XmlElement("MyTime", DataType:="time")> DateTime
 
         Return DateTime.Now 'this is just something silly
 

@@ -19,19 +19,21 @@ Public Class UploadTests
     End Sub
 
     <Fact>
-    Public Sub CountsAndUploadsNewProspectsToTheService()
+    Public Sub UploadPageSendsNewProspectsToTheService()
         LayDevice()
         Dim util As New FenriVex.PPC.BusinessObjects.MZ_Util
-        Assert.Equal(0, util.CheckForChanges())
         For Each name As String In New String() {"Ann", "Bo"}
             Assert.True(util.AddProspect(name, "Upload", "Q", "1 Main", "", "Oslo", "OS", "0150", "NO", "555", "a@b.c", "25", "Visa", "5", "2027", "4111", "1", Date.Now))
         Next
-        Assert.Equal(2, util.CheckForChanges())
-        Assert.Equal(-3, util.GetTempId())
-
-        Assert.True(util.CheckConnection())
-        Assert.True(util.AddProspectsToServer())
+        Dim html As String = New CB_EX_upload.HTTPPage().Init("", "")
+        Assert.Contains("There are 2 new records to upload to server.", html)
+        Assert.Contains("You are currently connected to server.", html)
+        Assert.Contains("New prospects uploaded successfully.", New CB_EX_upload.HTTPPage().Init("upload=true", ""))
         Assert.Equal(0, util.CheckForChanges())
+
+        ' The service's EchoString answers with its time of day.
+        Dim t As Date = New Server.MZ_WS With {.Url = util.GetURL()}.EchoString("")
+        Assert.True(Math.Abs((Date.Now.TimeOfDay - t.TimeOfDay).TotalMinutes) < 1)
     End Sub
 
 End Class

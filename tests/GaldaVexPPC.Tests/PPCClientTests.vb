@@ -1,10 +1,11 @@
 Imports System.IO
-Imports System.Xml
+Imports System.Windows.Forms
 Imports GaldaVex.PPC.BusinessObjects
 Imports GaldaVex.PPC.Setup
+Imports GaldaVex.PPC.WinForms
 Imports Xunit
 
-' The Pocket PC client's business objects as its forms call them: the device database made by the
+' The Pocket PC client's forms and business objects: the device database made by the
 ' GaldaVex setup (001) on the SQL CE stand-in, and the GaldaVex service (025) on the web host.
 Public Class PPCClientTests
 
@@ -40,6 +41,9 @@ Public Class PPCClientTests
     Public Sub LoginRemoteKeepsCredentialsForLocalLogin()
         Dim u As New Util()
         Assert.True(u.CheckConnection())
+        ' The service's EchoString answers with its time of day.
+        Dim t As Date = New Server.MB_WS With {.Url = u.GetURL()}.EchoString("")
+        Assert.True(Math.Abs((Date.Now.TimeOfDay - t.TimeOfDay).TotalMinutes) < 1)
         Assert.False(u.Login("u" & Tag, "wrong"))
         Assert.False(u.LoginLocal("u" & Tag, "pw" & Tag))
         Assert.True(u.Login("u" & Tag, "pw" & Tag))
@@ -50,35 +54,14 @@ Public Class PPCClientTests
 
     <Fact>
     Public Sub DownloadStoresTheSourcesWithTheirSamples()
-        Dim doc As New XmlDocument()
-        doc.LoadXml(New WaterSource().GetRemoteWaterSourceXML())
-        Call New Util().CleanDatabase()
-        For Each n As XmlNode In doc.DocumentElement.SelectNodes("WaterSource")
-            Dim ws As New WaterSource()
-            ws.Id = CInt(n.Attributes("Id").Value)
-            ws.Name = n("Name").InnerText
-            ws.Location = n("Location").InnerText
-            ws.Latitude = n("Latitude").InnerText
-            ws.Longitude = n("Longitude").InnerText
-            ws.Samples = New ArrayList()
-            For Each sn As XmlNode In n.SelectNodes("Sample")
-                Dim s As New Sample()
-                s.Id = CInt(sn.Attributes("Id").Value)
-                s.WaterSourceId = CInt(sn("WaterSourceId").InnerText)
-                s.SampleDate = sn("SampleDate").InnerText
-                s.pH = sn("pH").InnerText
-                s.Notes = sn("Notes").InnerText
-                ws.Samples.Add(s)
-            Next
-            ws.Insert()
-        Next
+        Dim form As New frmDownload(New Form)
+        form.Show()
+        Assert.Contains("Are you sure you want to save this data?", Click(form, "cmdSave_Click"))
         Dim stored As New WaterSource(SourceId)
         Assert.Equal("Pond " & Tag, stored.Name)
         Assert.Equal("Hill", stored.Location)
         Assert.Equal("2.5", stored.Longitude)
-        Dim smp As Sample = Assert.Single(stored.Samples)
-        Assert.Equal("seed " & Tag, smp.Notes)
-        Assert.Equal("7.0", smp.pH)
+        Assert.Equal("7.0", stored.Samples.Cast(Of Sample).Single(Function(x) x.Notes = "seed " & Tag).pH)
         Assert.Contains(New WaterSource().GetWaterSourceList().ToArray(), Function(w) CType(w, WaterSource).Id = SourceId)
     End Sub
 
@@ -94,27 +77,14 @@ Public Class PPCClientTests
     End Sub
 
     <Fact>
-    Public Sub UploadSendsNewSamplesAndTheServerHoldsThem()
-        Dim s As Sample = NewSample("upload " & Tag)
-        Dim doc As New XmlDocument()
-        doc.Load("\Program Files\MB_PPC\Samples.xml")
-        For Each ns As Sample In New Sample().GetNewSamples()
-            Dim e As XmlElement = doc.CreateElement("Sample")
-            e.SetAttribute("Id", CStr(ns.Id))
-            For Each pair As String() In New String()() {New String() {"WaterSourceId", CStr(ns.WaterSourceId)}, New String() {"SampleDate", ns.SampleDate}, _
-                    New String() {"Temperature", ns.Temperature}, New String() {"pH", ns.pH}, New String() {"Ammonia", ns.Ammonia}, _
-                    New String() {"Nitrate", ns.Nitrate}, New String() {"Nitrite", ns.Nitrite}, New String() {"Notes", ns.Notes}}
-                e.AppendChild(doc.CreateElement(pair(0))).InnerText = pair(1)
-            Next
-            doc.DocumentElement.AppendChild(e)
-        Next
-        Assert.True(s.AddSamplesToServer(doc.InnerXml))
-        s.Delete()
-        Dim server As New XmlDocument()
-        server.LoadXml(New WaterSource().GetRemoteWaterSourceXML())
-        Dim sent As XmlNode = server.SelectSingleNode("//WaterSource[@Id='" & SourceId & "']/Sample[Notes='upload " & Tag & "']")
-        Assert.NotNull(sent)
-        Assert.Equal("7.2", sent("pH").InnerText)
+    Public Sub UploadSendsNewSamplesAndBringsThemBackWithTheServersId()
+        NewSample("upload " & Tag)
+        Dim form As New frmUpload(New Form)
+        form.Show()
+        Assert.Contains("Data was saved. Downloading new data...", Click(form, "cmdUpload_Click"))
+        Dim sent As Sample = New WaterSource(SourceId).Samples.Cast(Of Sample).Single(Function(x) x.Notes = "upload " & Tag)
+        Assert.True(sent.Id > 0)
+        Assert.Equal("7.2", sent.pH)
     End Sub
 
 End Class
