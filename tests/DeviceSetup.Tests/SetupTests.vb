@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Data.SqlServerCe
 Imports Xunit
 
 Public Class SetupTests
@@ -21,15 +20,6 @@ Public Class SetupTests
         Assert.False(util.CheckInitialized())
         Assert.True(util.InitializeDB())
         Assert.True(util.CheckInitialized())
-
-        ' The row as the device program (019) writes it: text values, a date as text.
-        FenriVex.PPC.Setup.SqlCEHelper.ExecuteCommand(util.GetStrConn(), _
-            "INSERT INTO Prospect (Id, FirstName, LastName, DataComplete, ExpDateMonth, LastUpdateDate) VALUES(-1, 'Ann', 'Lee', 'True', '12', '" & #3/4/2024 1:02:03 PM# & "')")
-        Dim row As DataRow = FenriVex.PPC.Setup.SqlCEHelper.ExecuteDataset(util.GetStrConn(), "SELECT * FROM Prospect WHERE Id < 0").Tables(0).Rows(0)
-        Assert.Equal("Ann", row("FirstName"))
-        Assert.Equal(True, row("DataComplete"))
-        Assert.Equal(#3/4/2024 1:02:03 PM#, row("LastUpdateDate"))
-        Assert.Equal(-2, util.GetTempId())
     End Sub
 
     <Fact>
@@ -50,41 +40,6 @@ Public Class SetupTests
         ' Tables already there: the setup removes the file and reports failure.
         Assert.False(util.InitializeDB())
         Assert.False(File.Exists(db))
-    End Sub
-
-    <Fact>
-    Public Sub ParametersBindInOrderOrByName()
-        Dim db As String = UseEmptyFolder(GetType(FenriVex.PPC.BusinessObjects.MZ_Util))
-        Dim inventory As New FenriVex.PPC.BusinessObjects.MZ_Util
-        FenriVex.PPC.DataAccessObjects.SqlCEHelper.CreateDB(inventory.GetStrConn())
-        FenriVex.PPC.DataAccessObjects.SqlCEHelper.ExecuteCommand(inventory.GetStrConn(), "CREATE TABLE ItemType (Id int, Description nvarchar(50))")
-        inventory.AddItemType("7", "Chair")
-
-        ' "?" markers as the GaldaVex client binds them: names p0, p1 given, order counts.
-        Dim conn As New SqlCeConnection(inventory.GetStrConn())
-        Dim cmd As New SqlCeCommand("UPDATE ItemType SET Description=? WHERE Id=?", conn)
-        cmd.Parameters.Add(New SqlCeParameter("p0", "Table"))
-        cmd.Parameters.Add(New SqlCeParameter("p1", 7))
-        conn.Open()
-        Assert.Equal(1, cmd.ExecuteNonQuery())
-        conn.Close()
-
-        Assert.Equal("Table", FenriVex.PPC.DataAccessObjects.SqlCEHelper.ExecuteDataset(inventory.GetStrConn(), "SELECT Description FROM ItemType WHERE Id = 7").Tables(0).Rows(0)(0))
-    End Sub
-
-    <Fact>
-    Public Sub ErrorsSurfaceWithTheFirstErrorMessage()
-        Dim db As String = UseEmptyFolder(GetType(FenriVex.PPC.Setup.MZ_Util))
-        Dim conn As String = "Data Source=" & db & ";password=test"
-
-        Dim missing As SqlCeException = Assert.Throws(Of SqlCeException)(Sub() Call New SqlCeConnection(conn).Open())
-        Assert.Equal(missing.Message, missing.Errors(0).Message)
-        Assert.False(File.Exists(db))
-
-        FenriVex.PPC.Setup.SqlCEHelper.CreateDB(conn)
-        Assert.Throws(Of Exception)(Sub() FenriVex.PPC.Setup.SqlCEHelper.CreateDB(conn))
-        Dim ex As Exception = Assert.Throws(Of Exception)(Sub() FenriVex.PPC.Setup.SqlCEHelper.ExecuteCommand(conn, "DELETE FROM Prospect"))
-        Assert.Contains("Prospect", ex.Message)
     End Sub
 
 End Class

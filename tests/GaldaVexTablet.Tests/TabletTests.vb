@@ -33,7 +33,7 @@ Public Class TabletTests
         Dim image() As Byte = Convert.FromBase64String("R0lGODlhAQABAIAAAP///wAAACH5BAEAAAAALAAAAAABAAEAAAICRAEAOw==")
         Dim notes() As Byte = New Ink().Save(PersistenceFormat.Gif, CompressionMode.Default)
         Dim wsId As Integer = ServerInsert("INSERT INTO WaterSource (Name, Location, ImageName, ImageFile) VALUES ('Creek', 'North', 'creek.gif', @f)", New SqlParameter("@f", image))
-        Dim sId As Integer = ServerInsert("INSERT INTO Sample (WaterSourceId, SampleDate, pH, Notes, ImageNotes) VALUES (" & wsId & ", '1/2/2024', 6.8, 'clear', @n)", New SqlParameter("@n", notes))
+        Dim sId As Integer = ServerInsert("INSERT INTO Sample (WaterSourceId, SampleDate, pH, Notes, ImageNotes) VALUES (@w, '1/2/2024', 6.8, 'clear', @n)", New SqlParameter("@w", wsId), New SqlParameter("@n", notes))
 
         Dim source As New WaterSource
         Dim doc As New XmlDocument
