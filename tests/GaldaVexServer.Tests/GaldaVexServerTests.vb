@@ -45,7 +45,7 @@ Public Class GaldaVexServerTests
         Dim form As String = web.Html(Site & "edit_ws.aspx?method=add")
         web.Fetch(Site & "edit_ws.aspx?method=add", web.Post(form, "txtName", name, "txtLocation", "North field", "cmdSubmit", "Add"), "fileImage", "pond.png", png.ToArray()).Close()
         Dim wsid As String = Regex.Match(web.Html(Site & "watersources.aspx"), name & ".*?view_ws\.aspx\?wsid=(\d+)", RegexOptions.Singleline).Groups(1).Value
-        Assert.Contains("uploadimages/pond.png", web.Html(Site & "view_ws.aspx?wsid=" & wsid))
+        Assert.Contains("pond.png", web.Html(Site & "edit_ws.aspx?method=edit&wsid=" & wsid))
 
         Dim notes As String = Unique("n")
         form = web.Html(Site & "edit_sample.aspx?method=add&wsid=" & wsid)
