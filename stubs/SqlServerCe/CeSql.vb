@@ -45,10 +45,9 @@ Namespace System.Data.SqlServerCe
 
         Private Const Opts As RegexOptions = RegexOptions.IgnoreCase
 
-        ' SQL CE forms that SQLite lacks: INFORMATION_SCHEMA.TABLES, int IDENTITY columns (made
-        ' INTEGER PRIMARY KEY AUTOINCREMENT), ALTER COLUMN ... IDENTITY (seed, step) (the next Id
-        ' kept in sqlite_sequence, so for tables made with an int IDENTITY column), and CE's
-        ' case-insensitive text columns.
+        ' SQL CE forms that SQLite lacks: INFORMATION_SCHEMA.TABLES, ALTER COLUMN ... IDENTITY
+        ' (seed, step) (the next Id kept in sqlite_sequence, so for the AUTOINCREMENT tables that
+        ' replication makes), and CE's case-insensitive text columns.
         Friend Shared Function Translate(ByVal sql As String) As String
             sql = Regex.Replace(sql, "\bINFORMATION_SCHEMA\.TABLES\b", _
                 "(SELECT name COLLATE NOCASE AS TABLE_NAME, 'TABLE' AS TABLE_TYPE FROM sqlite_master WHERE type = 'table')", Opts)
@@ -60,7 +59,6 @@ Namespace System.Data.SqlServerCe
                     "INSERT INTO sqlite_sequence (name, seq) SELECT name, " & last & " FROM sqlite_master WHERE type = 'table' AND name = '" & t & "' COLLATE NOCASE"
             End If
             If Regex.IsMatch(sql, "^\s*CREATE\s+TABLE\b", Opts) Then
-                sql = Regex.Replace(sql, "\bint\s+IDENTITY\s*\(\s*-?\d+\s*,\s*-?\d+\s*\)(\s+NOT\s+NULL)?(\s+PRIMARY\s+KEY)?", "INTEGER PRIMARY KEY AUTOINCREMENT", Opts)
                 sql = Regex.Replace(sql, "\b(nvarchar|nchar|ntext)\b(\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", Opts)
             End If
             Return sql
