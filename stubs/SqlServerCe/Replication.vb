@@ -11,14 +11,10 @@ Imports MySqlConnector
 Namespace System.Data.SqlServerCe
 
     Public Enum RdaTrackOption
-        TrackingOff = 0
         TrackingOn = 1
-        TrackingOnWithIndexes = 2
-        TrackingOffWithIndexes = 3
     End Enum
 
     Public Enum AddOption
-        ExistingDatabase = 0
         CreateDatabase = 1
     End Enum
 
@@ -33,9 +29,8 @@ Namespace System.Data.SqlServerCe
         ' Creates the local table from the query's columns and copies its rows. The error table
         ' is accepted: push errors surface as SqlCeException instead.
         Public Sub Pull(ByVal localTableName As String, ByVal sqlSelectString As String, ByVal oleDBConnectionString As String, ByVal trackOption As RdaTrackOption, ByVal errorTable As String)
-            Dim track As Boolean = trackOption = RdaTrackOption.TrackingOn OrElse trackOption = RdaTrackOption.TrackingOnWithIndexes
             CeRemote.Run(LocalConnectionString, CeRemote.FromOleDb(oleDBConnectionString), _
-                Sub(device, server) CeRemote.Copy(device, localTableName, sqlSelectString, server, True, track))
+                Sub(device, server) CeRemote.Copy(device, localTableName, sqlSelectString, server, True))
         End Sub
 
         ' Sends the rows added or changed on the device since the pull.
@@ -64,7 +59,7 @@ Namespace System.Data.SqlServerCe
         Public SubscriberConnectionString As String
 
         Public Sub AddSubscription(ByVal options As AddOption)
-            If options = AddOption.CreateDatabase Then Call New SqlCeEngine(SubscriberConnectionString).CreateDatabase()
+            Call New SqlCeEngine(SubscriberConnectionString).CreateDatabase()
         End Sub
 
         ' For every table of the publisher database: the device's changes go to the server, then
@@ -85,7 +80,7 @@ Namespace System.Data.SqlServerCe
                             exists = CLng(cmd.ExecuteScalar()) > 0
                         End Using
                         If exists Then CeRemote.Push(device, t, server)
-                        CeRemote.Copy(device, t, "SELECT * FROM " & t, server, Not exists, True)
+                        CeRemote.Copy(device, t, "SELECT * FROM " & t, server, Not exists)
                     Next
                 End Sub)
         End Sub
@@ -100,12 +95,10 @@ Namespace System.Data.SqlServerCe
         Private Sub New()
         End Sub
 
-        ' MySqlConnector's connection for a server given as "host" or "host,port".
+        ' MySqlConnector's connection for a server given as "host".
         Friend Shared Function Server(ByVal host As String, ByVal database As String, ByVal login As String, ByVal password As String) As String
             Dim b As New MySqlConnectionStringBuilder()
-            Dim parts() As String = host.Split(","c)
-            b.Server = parts(0).Replace("tcp:", "")
-            If parts.Length > 1 Then b.Port = CUInt(parts(1))
+            b.Server = host
             b.Database = database
             b.UserID = login
             b.Password = password
@@ -116,14 +109,7 @@ Namespace System.Data.SqlServerCe
         Friend Shared Function FromOleDb(ByVal connectionString As String) As String
             Dim b As New DbConnectionStringBuilder()
             b.ConnectionString = connectionString
-            Return Server(Value(b, "Data Source", "Server"), Value(b, "Initial Catalog", "Database"), Value(b, "User ID", "UID"), Value(b, "Password", "PWD"))
-        End Function
-
-        Private Shared Function Value(ByVal b As DbConnectionStringBuilder, ByVal ParamArray keys() As String) As String
-            For Each k As String In keys
-                If b.ContainsKey(k) Then Return CStr(b(k))
-            Next
-            Return ""
+            Return Server(CStr(b("Data Source")), CStr(b("Initial Catalog")), CStr(b("User ID")), CStr(b("Password")))
         End Function
 
         ' Opens the device database and the server, runs the work, and surfaces failures as
@@ -142,12 +128,14 @@ Namespace System.Data.SqlServerCe
         End Sub
 
         ' Copies the query's rows into the device table, first creating it from the query's
-        ' columns (an auto-increment or single int key becomes the table's identity) or emptying it.
-        Friend Shared Sub Copy(ByVal device As SqliteConnection, ByVal table As String, ByVal sql As String, ByVal server As MySqlConnection, ByVal create As Boolean, ByVal track As Boolean)
+        ' columns (an auto-increment or single int key becomes the table's identity) or emptying it;
+        ' a table emptied keeps its identity counter (the device's own seed).
+        Friend Shared Sub Copy(ByVal device As SqliteConnection, ByVal table As String, ByVal sql As String, ByVal server As MySqlConnection, ByVal create As Boolean)
             Using cmd As New MySqlCommand(sql, server), r As MySqlDataReader = cmd.ExecuteReader(), tx As SqliteTransaction = device.BeginTransaction()
                 Dim cols As New List(Of String)
                 Dim defs As New List(Of String)
                 Dim keys As New List(Of String)
+                Dim ident As String = Nothing
                 Dim schema As DataTable = r.GetSchemaTable()
                 Dim keyCount As Integer = schema.Select("IsKey = True").Length
                 For Each c As DataRow In schema.Rows
@@ -156,6 +144,7 @@ Namespace System.Data.SqlServerCe
                     cols.Add(name)
                     If CBool(c("IsAutoIncrement")) OrElse (CBool(c("IsKey")) AndAlso keyCount = 1 AndAlso colType = "int") Then
                         defs.Add(name & " INTEGER PRIMARY KEY AUTOINCREMENT")
+                        ident = name
                     Else
                         defs.Add(name & " " & colType)
                         If CBool(c("IsKey")) Then keys.Add(name)
@@ -164,6 +153,7 @@ Namespace System.Data.SqlServerCe
                 If keys.Count > 0 Then defs.Add("PRIMARY KEY (" & String.Join(", ", keys) & ")")
                 Dim ddl As String = "CREATE TABLE [" & table & "] (" & String.Join(", ", defs) & ")"
                 If Not create Then ddl = "DELETE FROM [" & table & "]"
+                Dim seq As Object = If(create, Nothing, Exec(device, "SELECT seq FROM sqlite_sequence WHERE name = ?", table))
                 Exec(device, ddl)
                 Using ins As New SqliteCommand("INSERT INTO [" & table & "] (" & String.Join(", ", cols) & ") VALUES (" & String.Join(", ", cols.ConvertAll(Function(n) "?")) & ")", device)
                     While r.Read()
@@ -177,13 +167,20 @@ Namespace System.Data.SqlServerCe
                     End While
                 End Using
                 Exec(device, "CREATE TABLE IF NOT EXISTS __sysChanges (TableName nvarchar COLLATE NOCASE, RowId INTEGER, Operation nchar(1), PRIMARY KEY (TableName, RowId))")
-                If create AndAlso track Then
+                If create Then
                     Exec(device, "CREATE TRIGGER [__sysInsert_" & table & "] AFTER INSERT ON [" & table & "] BEGIN " & _
                         "INSERT OR REPLACE INTO __sysChanges VALUES ('" & table & "', NEW.rowid, 'I'); END")
                     Exec(device, "CREATE TRIGGER [__sysUpdate_" & table & "] AFTER UPDATE ON [" & table & "] BEGIN " & _
                         "INSERT OR IGNORE INTO __sysChanges VALUES ('" & table & "', NEW.rowid, 'U'); END")
+                    ' A row added without its Id (NEW's Id is then -1) takes the counter's next Id when
+                    ' free, as SQL CE's identity does, also below the highest Id in the table.
+                    If ident IsNot Nothing Then Exec(device, "CREATE TRIGGER [__sysIdentity_" & table & "] BEFORE INSERT ON [" & table & "] WHEN NEW." & ident & " = -1 BEGIN " & _
+                        "INSERT INTO [" & table & "] (" & String.Join(", ", cols) & ") VALUES (" & String.Join(", ", cols.ConvertAll(Function(n) If(n = ident, _
+                        "(SELECT seq + 1 FROM sqlite_sequence WHERE name = '" & table & "' AND seq + 1 NOT IN (SELECT " & ident & " FROM [" & table & "]))", "NEW." & n))) & _
+                        "); SELECT RAISE(IGNORE); END")
                 End If
-                Exec(device, "DELETE FROM __sysChanges WHERE TableName = '" & table & "'")
+                If Not create Then Exec(device, "UPDATE sqlite_sequence SET seq = ? WHERE name = ?", seq, table)
+                Exec(device, "DELETE FROM __sysChanges WHERE TableName = ?", table)
                 tx.Commit()
             End Using
         End Sub
@@ -226,14 +223,17 @@ Namespace System.Data.SqlServerCe
                 Next
                 tx.Commit()
             End Using
-            Exec(device, "DELETE FROM __sysChanges WHERE TableName = '" & table & "'")
+            Exec(device, "DELETE FROM __sysChanges WHERE TableName = ?", table)
         End Sub
 
-        Private Shared Sub Exec(ByVal device As SqliteConnection, ByVal sql As String)
+        Private Shared Function Exec(ByVal device As SqliteConnection, ByVal sql As String, ByVal ParamArray values() As Object) As Object
             Using cmd As New SqliteCommand(sql, device)
-                cmd.ExecuteNonQuery()
+                For Each v As Object In values
+                    cmd.Parameters.Add(New SqliteParameter() With {.Value = v})
+                Next
+                Return cmd.ExecuteScalar()
             End Using
-        End Sub
+        End Function
 
         ' The SQL CE column type for a server column's type (as the stand-in's reader maps it back).
         Private Shared Function CeType(ByVal t As Type) As String

@@ -39,8 +39,9 @@ Public Class OrdersClientTests
         Return ids
     End Function
 
-    Private Shared Function Scalar(ByVal sql As String) As Object
+    Private Shared Function Scalar(ByVal sql As String, Optional ByVal id As Integer = 0) As Object
         Using conn As New MySqlConnection(DBConn), cmd As New MySqlCommand(sql, conn)
+            cmd.Parameters.AddWithValue("@id", id)
             conn.Open()
             Return cmd.ExecuteScalar()
         End Using
@@ -61,10 +62,12 @@ Public Class OrdersClientTests
         End Try
     End Sub
 
+    ' The server's order lies above the device's Id; for 021, which seeds above the pulled Ids by
+    ' its own code, below it.
     <Theory>
-    <InlineData("MergeOrdersPPCClient")>
-    <InlineData("RDAOrdersPPCClient")>
-    Public Sub SyncSendsTheDeviceOrderAndBringsTheServersOrder(ByVal client As String)
+    <InlineData("MergeOrdersPPCClient", 5000)>
+    <InlineData("RDAOrdersPPCClient", -4000)>
+    Public Sub SyncSendsTheDeviceOrderAndBringsTheServersOrder(ByVal client As String, ByVal offset As Integer)
         Dim form As Form = Start(client)
         Try
             ' Add Order tab: 4 of the first product and 7 of the second.
@@ -76,12 +79,17 @@ Public Class OrdersClientTests
             Dim deviceId As Integer = OrderIds(form).Max()
             Assert.True(deviceId >= 10000)
 
-            Dim serverId As Integer = CInt(Scalar("INSERT INTO Orders (OrderDate) VALUES ('2024-08-09 10:00:00'); SELECT LASTVAL(Orders_seq)"))
+            Dim serverId As Integer = deviceId + offset
+            Scalar("INSERT INTO Orders (Id, OrderDate) VALUES (@id, '2024-08-09 10:00:00')", serverId)
             Assert.DoesNotContain(serverId, OrderIds(form))
 
             Click(form, "mnuMainSync_Click")
-            Assert.Equal(11L, CLng(Scalar("SELECT SUM(Quantity) FROM OrderItems WHERE OrderId = " & deviceId)))
+            Assert.Equal(11L, CLng(Scalar("SELECT SUM(Quantity) FROM OrderItems WHERE OrderId = @id", deviceId)))
             Assert.Contains(serverId, OrderIds(form))
+            ' The device's next order takes the device's own next Id.
+            CType(Ctl(form, "tabMain"), TabControl).SelectedIndex = 1
+            Click(form, "cmdSubmit_Click")
+            Assert.Contains(deviceId + 1, OrderIds(form))
         Finally
             form.Close()
         End Try
