@@ -184,6 +184,7 @@ namespace GaldaVex.Tablet.WinForms
         private void mnuFileExit_Click(object sender, System.EventArgs e)
         {
             Application.Exit();
+            Environment.Exit(0);
         }
     }
 }

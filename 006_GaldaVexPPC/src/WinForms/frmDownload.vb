@@ -142,6 +142,7 @@ Public Class frmDownload
 
     Private Sub mnuItemFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click
         System.Windows.Forms.Application.Exit()
+        End
     End Sub
 
    

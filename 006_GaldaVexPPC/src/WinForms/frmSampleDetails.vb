@@ -111,6 +111,7 @@ Public Class frmSampleDetails
     Private Sub mnuItemFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click
         ' This ends the whole application, not just this screen.
         Application.Exit()
+        End
     End Sub
 End Class
 End Namespace

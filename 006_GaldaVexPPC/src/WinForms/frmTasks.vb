@@ -100,6 +100,7 @@ Public Class frmTasks
 
     Private Sub mnuItemFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click
         Application.Exit()
+        End
     End Sub
 
 

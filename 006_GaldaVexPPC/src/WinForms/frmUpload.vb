@@ -52,6 +52,7 @@ Public Class frmUpload
 
     Private Sub mnuItemFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click
         Application.Exit()
+        End
     End Sub
 
     Private Sub cmdUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpload.Click

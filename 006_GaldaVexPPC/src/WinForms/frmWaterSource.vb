@@ -109,6 +109,7 @@ Namespace WinForms
 
         Private Sub mnuItemFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click
             Application.Exit()
+            End
         End Sub
 
         Private Sub cmdViewDetails_Click(ByVal sender As Object, ByVal e As System.EventArgs)
