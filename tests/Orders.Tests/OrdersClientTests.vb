@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports MySqlConnector
 Imports Xunit
@@ -22,14 +21,6 @@ Public Class OrdersClientTests
         form.Show()
         Return form
     End Function
-
-    Private Shared Function Ctl(ByVal form As Form, ByVal name As String) As Control
-        Return CType(form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Control)
-    End Function
-
-    Private Shared Sub Click(ByVal form As Form, ByVal handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {Nothing, EventArgs.Empty})
-    End Sub
 
     Private Shared Function OrderIds(ByVal form As Form) As List(Of Integer)
         Dim ids As New List(Of Integer)
