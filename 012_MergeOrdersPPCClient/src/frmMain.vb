@@ -220,9 +220,8 @@ Public Class frmMain
 
             'get current orderid
             DSt = New DataSet
-            ' The new order's Id is taken as the highest Id in Orders, read right after the
-            ' insert.
-            sqlText = "SELECT Max(Id) from Orders"
+            ' The new order's Id is the identity its insert just gave it, on the same connection.
+            sqlText = "SELECT @@IDENTITY"
             Adapter = New SqlCeDataAdapter(sqlText, Conn)
             Adapter.Fill(DSt)
             CurrentOrder = CInt(DSt.Tables(0).Rows(0).Item(0))

@@ -47,8 +47,10 @@ Namespace System.Data.SqlServerCe
 
         ' SQL CE forms that SQLite lacks: INFORMATION_SCHEMA.TABLES, ALTER COLUMN ... IDENTITY
         ' (seed, step) (the next Id kept in sqlite_sequence, so for the AUTOINCREMENT tables that
-        ' replication makes), and CE's case-insensitive text columns.
-        Friend Shared Function Translate(ByVal sql As String) As String
+        ' replication makes), @@IDENTITY (the connection's last identity), and CE's
+        ' case-insensitive text columns.
+        Friend Shared Function Translate(ByVal sql As String, ByVal identity As Object) As String
+            sql = Regex.Replace(sql, "@@IDENTITY\b", If(identity Is Nothing, "NULL", CStr(identity)), Opts)
             sql = Regex.Replace(sql, "\bINFORMATION_SCHEMA\.TABLES\b", _
                 "(SELECT name COLLATE NOCASE AS TABLE_NAME, 'TABLE' AS TABLE_TYPE FROM sqlite_master WHERE type = 'table')", Opts)
             Dim m As Match = Regex.Match(sql, "^\s*ALTER\s+TABLE\s+(\w+)\s+ALTER\s+COLUMN\s+\w+\s+IDENTITY\s*\(\s*(-?\d+)\s*,\s*(-?\d+)\s*\)\s*$", Opts)
@@ -66,8 +68,8 @@ Namespace System.Data.SqlServerCe
 
         ' The command on the SQLite connection: "?" markers take the parameters in order, "@name"
         ' markers by name.
-        Friend Shared Function Command(ByVal sql As String, ByVal conn As SqliteConnection, ByVal params As SqlCeParameterCollection) As SqliteCommand
-            Dim cmd As New SqliteCommand(Translate(sql), conn)
+        Friend Shared Function Command(ByVal sql As String, ByVal conn As SqlCeConnection, ByVal params As SqlCeParameterCollection) As SqliteCommand
+            Dim cmd As New SqliteCommand(Translate(sql, conn.Identity), conn.Native)
             Dim positional As Boolean = sql.IndexOf("?"c) >= 0
             For Each p As SqlCeParameter In params.Items
                 Dim sp As New SqliteParameter()
@@ -77,6 +79,19 @@ Namespace System.Data.SqlServerCe
             Next
             Return cmd
         End Function
+
+        ' After an INSERT, the Id it gave its row becomes the connection's identity. A row whose Id
+        ' the identity trigger chose is added by the trigger, the INSERT itself then changing no
+        ' row; that Id is the one the table's counter (sqlite_sequence) has moved on to.
+        Friend Shared Sub Inserted(ByVal sql As String, ByVal conn As SqlCeConnection, ByVal changed As Integer)
+            Dim m As Match = Regex.Match(sql, "^\s*INSERT\s+INTO\s+\[?(\w+)", Opts)
+            If Not m.Success Then Return
+            If changed = 0 Then
+                conn.Identity = CeRemote.Exec(conn.Native, "SELECT seq FROM sqlite_sequence WHERE name = ? COLLATE NOCASE", m.Groups(1).Value)
+            Else
+                conn.Identity = CeRemote.Exec(conn.Native, "SELECT last_insert_rowid()")
+            End If
+        End Sub
 
         ' Fills a new table of the DataSet. A datetime column holding text in the device's own date
         ' form (the code writes dates into its SQL as text) is read as that date, a bit column

@@ -226,7 +226,7 @@ Namespace System.Data.SqlServerCe
             Exec(device, "DELETE FROM __sysChanges WHERE TableName = ?", table)
         End Sub
 
-        Private Shared Function Exec(ByVal device As SqliteConnection, ByVal sql As String, ByVal ParamArray values() As Object) As Object
+        Friend Shared Function Exec(ByVal device As SqliteConnection, ByVal sql As String, ByVal ParamArray values() As Object) As Object
             Using cmd As New SqliteCommand(sql, device)
                 For Each v As Object In values
                     cmd.Parameters.Add(New SqliteParameter() With {.Value = v})

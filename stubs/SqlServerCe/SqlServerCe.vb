@@ -38,6 +38,7 @@ Namespace System.Data.SqlServerCe
 
         Private connString As String
         Friend Native As SqliteConnection
+        Friend Identity As Object
 
         Public Sub New(ByVal connectionString As String)
             connString = connectionString
@@ -103,8 +104,10 @@ Namespace System.Data.SqlServerCe
 
         Public Function ExecuteNonQuery() As Integer
             Try
-                Using cmd As SqliteCommand = CeSql.Command(CommandText, Connection.Native, Parameters)
-                    Return cmd.ExecuteNonQuery()
+                Using cmd As SqliteCommand = CeSql.Command(CommandText, Connection, Parameters)
+                    Dim changed As Integer = cmd.ExecuteNonQuery()
+                    CeSql.Inserted(CommandText, Connection, changed)
+                    Return changed
                 End Using
             Catch ex As SqliteException
                 Throw CeSql.Failure(ex)
@@ -113,7 +116,7 @@ Namespace System.Data.SqlServerCe
 
         Public Function ExecuteScalar() As Object
             Try
-                Using cmd As SqliteCommand = CeSql.Command(CommandText, Connection.Native, Parameters)
+                Using cmd As SqliteCommand = CeSql.Command(CommandText, Connection, Parameters)
                     Return cmd.ExecuteScalar()
                 End Using
             Catch ex As SqliteException
@@ -133,7 +136,7 @@ Namespace System.Data.SqlServerCe
 
         Public Function Fill(ByVal dataSet As DataSet) As Integer
             Try
-                Using cmd As SqliteCommand = CeSql.Command(selectCommand.CommandText, selectCommand.Connection.Native, selectCommand.Parameters)
+                Using cmd As SqliteCommand = CeSql.Command(selectCommand.CommandText, selectCommand.Connection, selectCommand.Parameters)
                     Return CeSql.Fill(cmd, dataSet)
                 End Using
             Catch ex As SqliteException

@@ -30,6 +30,21 @@ Public Class OrdersClientTests
         Return ids
     End Function
 
+    ' Add Order tab: 4 of the first product and 7 of the second.
+    Private Shared Sub AddOrder(ByVal form As Form)
+        CType(Ctl(form, "tabMain"), TabControl).SelectedIndex = 1
+        Ctl(form, "txtQty1").Text = "4"
+        CType(Ctl(form, "cboItem2"), ComboBox).SelectedIndex = 1
+        Ctl(form, "txtQty2").Text = "7"
+        Click(form, "cmdSubmit_Click")
+    End Sub
+
+    ' The items the View Orders tab shows for the order.
+    Private Shared Function ItemCount(ByVal form As Form, ByVal id As Integer) As Integer
+        CType(Ctl(form, "cboOrders"), ComboBox).SelectedIndex = OrderIds(form).IndexOf(id)
+        Return CType(CType(Ctl(form, "dgOrderItems"), DataGrid).DataSource, DataTable).Rows.Count
+    End Function
+
     Private Shared Function Scalar(ByVal sql As String, Optional ByVal id As Integer = 0) As Object
         Using conn As New MySqlConnection(DBConn), cmd As New MySqlCommand(sql, conn)
             cmd.Parameters.AddWithValue("@id", id)
@@ -61,12 +76,7 @@ Public Class OrdersClientTests
     Public Sub SyncSendsTheDeviceOrderAndBringsTheServersOrder(ByVal client As String, ByVal offset As Integer)
         Dim form As Form = Start(client)
         Try
-            ' Add Order tab: 4 of the first product and 7 of the second.
-            CType(Ctl(form, "tabMain"), TabControl).SelectedIndex = 1
-            Ctl(form, "txtQty1").Text = "4"
-            CType(Ctl(form, "cboItem2"), ComboBox).SelectedIndex = 1
-            Ctl(form, "txtQty2").Text = "7"
-            Click(form, "cmdSubmit_Click")
+            AddOrder(form)
             Dim deviceId As Integer = OrderIds(form).Max()
             Assert.True(deviceId >= 10000)
 
@@ -77,10 +87,11 @@ Public Class OrdersClientTests
             Click(form, "mnuMainSync_Click")
             Assert.Equal(11L, CLng(Scalar("SELECT SUM(Quantity) FROM OrderItems WHERE OrderId = @id", deviceId)))
             Assert.Contains(serverId, OrderIds(form))
-            ' The device's next order takes the device's own next Id.
-            CType(Ctl(form, "tabMain"), TabControl).SelectedIndex = 1
-            Click(form, "cmdSubmit_Click")
+            ' The device's next order takes the device's own next Id, and its items go on it.
+            AddOrder(form)
             Assert.Contains(deviceId + 1, OrderIds(form))
+            Assert.Equal(2, ItemCount(form, deviceId + 1))
+            Assert.Equal(0, ItemCount(form, serverId))
         Finally
             form.Close()
         End Try
