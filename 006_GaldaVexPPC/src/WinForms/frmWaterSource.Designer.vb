@@ -76,7 +76,7 @@ Namespace WinForms
             'cmdAddSample
             '
             Me.cmdAddSample.Location = New System.Drawing.Point(8, 216)
-            Me.cmdAddSample.Size = New System.Drawing.Size(104, 20)
+            Me.cmdAddSample.Size = New System.Drawing.Size(104, 22)
             Me.cmdAddSample.Text = "Add Sample"
             '
             'lblLat
@@ -105,13 +105,13 @@ Namespace WinForms
             'cmdCancel
             '
             Me.cmdCancel.Location = New System.Drawing.Point(128, 240)
-            Me.cmdCancel.Size = New System.Drawing.Size(104, 20)
+            Me.cmdCancel.Size = New System.Drawing.Size(104, 22)
             Me.cmdCancel.Text = "Return to Tasks"
             '
             'cmdViewDetails
             '
             Me.cmdViewDetails.Location = New System.Drawing.Point(128, 216)
-            Me.cmdViewDetails.Size = New System.Drawing.Size(104, 20)
+            Me.cmdViewDetails.Size = New System.Drawing.Size(104, 22)
             Me.cmdViewDetails.Text = "View Details"
             '
             'lblError
