@@ -15,7 +15,7 @@ CREATE TABLE MMUser (
   FirstName VARCHAR(50),
   LastName VARCHAR(50),
   Email VARCHAR(100),
-  Password VARCHAR(50),
+  Password VARCHAR(100),
   RoleId INT
 );
 
@@ -75,7 +75,7 @@ BEGIN
 END //
 
 CREATE PROCEDURE sp_AddMMUser(IN pUsername VARCHAR(50), IN pFirstName VARCHAR(50), IN pLastName VARCHAR(50),
-  IN pEmail VARCHAR(100), IN pPassword VARCHAR(50), IN pRoleId INT)
+  IN pEmail VARCHAR(100), IN pPassword VARCHAR(100), IN pRoleId INT)
 BEGIN
   INSERT INTO MMUser (Username, FirstName, LastName, Email, Password, RoleId)
   VALUES (pUsername, pFirstName, pLastName, pEmail, pPassword, pRoleId);
@@ -83,7 +83,7 @@ BEGIN
 END //
 
 CREATE PROCEDURE sp_UpdateMMUser(IN pId INT, IN pUsername VARCHAR(50), IN pFirstName VARCHAR(50), IN pLastName VARCHAR(50),
-  IN pEmail VARCHAR(100), IN pPassword VARCHAR(50), IN pRoleId INT)
+  IN pEmail VARCHAR(100), IN pPassword VARCHAR(100), IN pRoleId INT)
 BEGIN
   UPDATE MMUser SET Username = pUsername, FirstName = pFirstName, LastName = pLastName, Email = pEmail,
     Password = pPassword, RoleId = pRoleId WHERE Id = pId;
@@ -144,8 +144,9 @@ END //
 DELIMITER ;
 
 INSERT INTO MMRole (Name, Description) VALUES ('Admin', 'Edits galleries and paintings');
+-- The built-in staff login admin / admin; the password kept as base64(salt):base64(hash).
 INSERT INTO MMUser (Username, FirstName, LastName, Email, Password, RoleId)
-  VALUES ('admin', 'Museum', 'Administrator', 'admin@localhost', 'admin', 1);
+  VALUES ('admin', 'Museum', 'Administrator', 'admin@localhost', 'n/6lyglIzXGT/9nFK6dlBw==:vHgm2SKVOltsN1gkbY/sTR8VQfM=', 1);
 
 INSERT INTO Gallery (Number, Name, MainImage, SmallImage) VALUES
   ('1', 'Dutch Masters', 'gallery1.jpg', 'gallery1_sm.jpg'),

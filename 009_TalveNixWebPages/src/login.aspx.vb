@@ -57,9 +57,9 @@ Public Class login
             If Request.QueryString("method") = "logout" Then
                 'sign out currently logged in user
                 FormsAuthentication.SignOut()
-                'destroy their cookie
+                'destroy their cookie: the browser drops it once it has expired
                 If Not Request.Cookies("userinfo") Is Nothing Then
-                    Request.Cookies("userinfo").Value = ""
+                    Response.Cookies("userinfo").Expires = DateTime.Now.AddYears(-1)
                 End If
                 'remove user from application context
                 Context.User = Nothing

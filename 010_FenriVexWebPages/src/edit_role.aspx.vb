@@ -86,7 +86,7 @@ Public Class edit_role
                 End If
             End If
             'i.e. concat the message on to the url and redirect
-            Response.Redirect("roles.aspx?message=" & sMessage)
+            Response.Redirect("roles.aspx?message=" & Server.UrlEncode(sMessage))
         End If
     End Sub
 

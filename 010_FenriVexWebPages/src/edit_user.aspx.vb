@@ -102,7 +102,7 @@ Public Class edit_user
                 End If
             End If
             'i.e. concat the message on to the url and redirect
-            Response.Redirect("users.aspx?message=" & sMessage)
+            Response.Redirect("users.aspx?message=" & Server.UrlEncode(sMessage))
         End If
     End Sub
 

@@ -13,7 +13,7 @@ CREATE TABLE MBUser (
   FirstName VARCHAR(50),
   LastName VARCHAR(50),
   Email VARCHAR(255),
-  Password VARCHAR(50),
+  Password VARCHAR(100),
   RoleId INT
 );
 
@@ -51,14 +51,14 @@ BEGIN
   UPDATE MBRole SET Name = pName, Description = pDescription WHERE Id = pId;
 END //
 CREATE PROCEDURE sp_AddMBUser(IN pUsername VARCHAR(50), IN pFirstName VARCHAR(50), IN pLastName VARCHAR(50),
-  IN pEmail VARCHAR(255), IN pPassword VARCHAR(50), IN pRoleId INT)
+  IN pEmail VARCHAR(255), IN pPassword VARCHAR(100), IN pRoleId INT)
 BEGIN
   INSERT INTO MBUser (Username, FirstName, LastName, Email, Password, RoleId)
     VALUES (pUsername, pFirstName, pLastName, pEmail, pPassword, pRoleId);
   SELECT LAST_INSERT_ID() AS Id;
 END //
 CREATE PROCEDURE sp_UpdateMBUser(IN pId INT, IN pUsername VARCHAR(50), IN pFirstName VARCHAR(50), IN pLastName VARCHAR(50),
-  IN pEmail VARCHAR(255), IN pPassword VARCHAR(50), IN pRoleId INT)
+  IN pEmail VARCHAR(255), IN pPassword VARCHAR(100), IN pRoleId INT)
 BEGIN
   UPDATE MBUser SET Username = pUsername, FirstName = pFirstName, LastName = pLastName, Email = pEmail,
     Password = pPassword, RoleId = pRoleId WHERE Id = pId;

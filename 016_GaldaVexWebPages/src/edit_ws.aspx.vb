@@ -78,7 +78,9 @@ Public Class edit_ws
                 'Submit image if uploaded...
                 If filename <> String.Empty AndAlso Me.fileImage.PostedFile.ContentLength > 0 _
                     AndAlso IsImageFile(Me.fileImage.PostedFile.InputStream, filename) Then
-                    'Save file
+                    'Save file, under a name of its own, so that another water source's image of
+                    'the same name does not replace it
+                    filename = Guid.NewGuid().ToString("N") & "_" & filename
                     Dim filePath As Object
                     filePath = Me.Server.MapPath("uploadimages") & "\\" & filename
                     Me.fileImage.PostedFile.SaveAs(CStr(filePath))
@@ -117,7 +119,7 @@ Public Class edit_ws
                 End If
             End If
 
-            Response.Redirect("watersources.aspx?message=" & message)
+            Response.Redirect("watersources.aspx?message=" & Server.UrlEncode(message))
         End If
 
     End Sub

@@ -64,8 +64,8 @@ Public Class [Global]
             'there is no customPrincipal, so we need to check the cookie
             If Not TypeOf (Context.User) Is CustomPrincipal Then
                 ' Get the forms authentication cookie from the browser.
-                If Request.Cookies.Item(cookieName) Is Nothing Or Request.Cookies.Item(cookieName) Is "" Then
-                    'renews the cookie when it is missing
+                If Request.Cookies.Item(cookieName) Is Nothing OrElse Request.Cookies.Item(cookieName).Value = "" Then
+                    'renews the cookie when it is missing or empty
                     Dim currentUser As New MBUser(CInt(User.Identity.Name))
                     userData = currentUser.Id & ";" & currentUser.RoleName & ";" & currentUser.Name & ";" & currentUser.Username
                     ' The renewed ticket is never persistent and lasts one hour, even if the user

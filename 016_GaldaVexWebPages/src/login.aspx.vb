@@ -184,6 +184,8 @@ Public Class login
         Try
             If user.NameIsTaken(Me.txtUsername_add.Text) Then
                 Me.lblMessage.Text = "ERROR: That name is already taken"
+            ElseIf Me.txtPassword_add.Text <> Me.txtConfirmPassword_add.Text Then
+                Me.lblMessage.Text = "ERROR: password and confirm password do not match"
             Else
                 user.Username = Me.txtUsername_add.Text
                 user.FirstName = Me.txtFirst_add.Text
@@ -194,15 +196,18 @@ Public Class login
                 user.RoleId = role.GetRoleIdByName("DEFAULT")
                 user.RoleName = "DEFAULT"
                 user.Password = Me.txtPassword_add.Text
-                user.Save()
-                Me.lblMessage.Text = "You were successfully registered in the DEFAULT role. Please talk to an administrator to upgrade your role assignment. Enter your id and password to login."
-                Me.pnlRegister.Visible = False
-                Me.pnlLogin.Visible = True
-                Me.lblLogin.Text = "Login"
+                If user.Save() Then
+                    Me.lblMessage.Text = "You were successfully registered in the DEFAULT role. Please talk to an administrator to upgrade your role assignment. Enter your id and password to login."
+                    Me.pnlRegister.Visible = False
+                    Me.pnlLogin.Visible = True
+                    Me.lblLogin.Text = "Login"
+                Else
+                    Me.lblMessage.Text = "ERROR saving user"
+                End If
             End If
         Catch ex As Exception
             ' The message is shown HTML-encoded by Page_Load.
-            Response.Redirect("login.aspx?message=" & ex.Message)
+            Response.Redirect("login.aspx?message=" & Server.UrlEncode(ex.Message))
         End Try
 
     End Sub

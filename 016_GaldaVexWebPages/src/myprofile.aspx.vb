@@ -95,7 +95,7 @@ Public Class myprofile
             ' Means a new password has been entered
 
             ' First check the old password for match
-            If profileUser.Password = txtOldPassword.Text Then
+            If profileUser.CheckPassword(txtOldPassword.Text) Then
                 ' Next, make sure the new passwords match
                 If txtNewPassword.Text = txtConfirmPassword.Text Then
                     profileUser.Password = txtNewPassword.Text

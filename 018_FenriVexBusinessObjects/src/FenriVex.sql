@@ -17,7 +17,7 @@ CREATE TABLE MMUser (
   FirstName NVARCHAR(50),
   LastName NVARCHAR(50),
   Email NVARCHAR(255),
-  Password NVARCHAR(50),
+  Password NVARCHAR(100),
   RoleId INT
 );
 
@@ -57,7 +57,7 @@ BEGIN
 END //
 
 CREATE PROCEDURE sp_AddMMUser(IN pUsername NVARCHAR(50), IN pFirstName NVARCHAR(50), IN pLastName NVARCHAR(50),
-  IN pEmail NVARCHAR(255), IN pPassword NVARCHAR(50), IN pRoleId INT)
+  IN pEmail NVARCHAR(255), IN pPassword NVARCHAR(100), IN pRoleId INT)
 BEGIN
   INSERT INTO MMUser (Username, FirstName, LastName, Email, Password, RoleId)
     VALUES (pUsername, pFirstName, pLastName, pEmail, pPassword, pRoleId);
@@ -65,7 +65,7 @@ BEGIN
 END //
 
 CREATE PROCEDURE sp_UpdateMMUser(IN pId INT, IN pUsername NVARCHAR(50), IN pFirstName NVARCHAR(50), IN pLastName NVARCHAR(50),
-  IN pEmail NVARCHAR(255), IN pPassword NVARCHAR(50), IN pRoleId INT)
+  IN pEmail NVARCHAR(255), IN pPassword NVARCHAR(100), IN pRoleId INT)
 BEGIN
   UPDATE MMUser SET Username = pUsername, FirstName = pFirstName, LastName = pLastName, Email = pEmail,
     Password = pPassword, RoleId = pRoleId WHERE Id = pId;

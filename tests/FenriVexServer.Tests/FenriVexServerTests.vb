@@ -1,4 +1,6 @@
+Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
+Imports Microsoft.ApplicationBlocks.Data
 Imports TalveNix.BusinessObjects
 Imports Xunit
 
@@ -43,6 +45,11 @@ Public Class FenriVexServerTests
         Dim rid As String = Regex.Match(form, "value=""(\d+)"">" & role & "<").Groups(1).Value
         web.Html(Site & "edit_user.aspx?method=add", web.Post(form, "txtUsername", user, "txtPassword", "pw", "lstRoles", rid, "cmdSubmit", "Add"))
         Assert.Matches(user & "<.*>" & role & "<", web.Html(Site & "users.aspx"))
+        ' The password is kept only as a hash, which logging in checks.
+        Dim conn As String = Configuration.ConfigurationManager.AppSettings("DBConn")
+        Assert.NotEqual("pw", SqlHelper.ExecuteDataset(conn, CommandType.Text, "SELECT Password FROM MMUser WHERE Username=@Username", New SqlParameter("@Username", user)).Tables(0).Rows(0)(0))
+        Assert.True(New MMUser().Login(user, "pw") > 0)
+        Assert.Equal(0, New MMUser().Login(user, "wrong"))
     End Sub
 
     <Fact>

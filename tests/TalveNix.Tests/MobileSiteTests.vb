@@ -41,6 +41,10 @@ Public Class MobileSiteTests
         Assert.Contains("Dutch Masters", gallery)
         Assert.Contains("The Milkmaid", gallery)
         Assert.Contains("The Night Watch", gallery)
+        ' Logging out takes back the login's userinfo cookie as well as the sign-in.
+        Using r As HttpWebResponse = desk.Fetch(Login & "?method=logout")
+            Assert.Matches("userinfo=;[^,]*expires=", r.Headers("Set-Cookie"))
+        End Using
     End Sub
 
 End Class

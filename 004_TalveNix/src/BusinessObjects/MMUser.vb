@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlClient
+Imports System.Security.Cryptography
 Imports TalveNix.DataAccessObjects
 
 Namespace BusinessObjects
@@ -55,7 +56,7 @@ Namespace BusinessObjects
                 Return mPassword
             End Get
             Set(ByVal Value As String)
-                mPassword = Value
+                mPassword = HashPassword(Value)
             End Set
         End Property
         Public Property RoleId() As Integer
@@ -161,12 +162,32 @@ Namespace BusinessObjects
         End Function
         Public Function Login(ByVal username As String, ByVal password As String) As Integer
             Dim sw As ArrayList = New ArrayList()
-            Dim query As String = "SELECT Id FROM MMUser WHERE Username=@Username AND Password=@Password"
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query, New SqlParameter("@Username", username & ""), New SqlParameter("@Password", password & ""))
-            If (ds.Tables(0).Rows.Count = 0) Then
+            Dim query As String = "SELECT Id, Password FROM MMUser WHERE Username=@Username"
+            Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query, New SqlParameter("@Username", username & ""))
+            If (ds.Tables(0).Rows.Count = 0) OrElse Not VerifyPassword(TryCast(ds.Tables(0).Rows(0)("Password"), String), password & "") Then
                 Return 0
             End If
             Return ds.Tables(0).Rows(0)("Id")
+        End Function
+        ' A password is stored as base64(salt):base64(hash), 10000 iterations. A stored value not
+        ' of that form is an earlier plain one, compared as it is.
+        Private Shared Function HashPassword(ByVal password As String) As String
+            Using kdf As New Rfc2898DeriveBytes(password & "", 16, 10000)
+                Return Convert.ToBase64String(kdf.Salt) & ":" & Convert.ToBase64String(kdf.GetBytes(20))
+            End Using
+        End Function
+        Private Shared Function VerifyPassword(ByVal stored As String, ByVal password As String) As Boolean
+            Dim parts() As String = (stored & "").Split(":"c)
+            If parts.Length <> 2 Then Return String.Equals(stored, password)
+            Try
+                Using kdf As New Rfc2898DeriveBytes(password, Convert.FromBase64String(parts(0)), 10000)
+                    Return Convert.ToBase64String(kdf.GetBytes(20)) = parts(1)
+                End Using
+            Catch ex As FormatException
+                Return String.Equals(stored, password)
+            Catch ex As ArgumentException
+                Return String.Equals(stored, password)
+            End Try
         End Function
         Public Function NameIsTaken(ByVal username As String)
             Dim query As String = "SELECT username FROM MMUser WHERE Username=@Username"

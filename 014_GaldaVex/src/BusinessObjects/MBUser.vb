@@ -1,5 +1,6 @@
 Imports GaldaVex.DataAccessObjects
 Imports System.Data.SqlClient
+Imports System.Security.Cryptography
 Imports System.Security.Principal
 
 Namespace BusinessObjects
@@ -79,16 +80,43 @@ Namespace BusinessObjects
 
     Function Login(username As String, password As String) As Integer
 
-      ' Check Id and Password combo
+      ' Check Id and Password combo: the password against the stored hash
       Dim alErr As New ArrayList
-      Dim strSQL As String = "SELECT Id FROM MBUser WHERE Username=@Username AND Password=@Password"
-      Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn, CommandType.Text, strSQL, New SqlParameter("@Username", If(username, String.Empty)), New SqlParameter("@Password", If(password, String.Empty)))
-      If ds.Tables(0).Rows.Count = 0 Then
+      Dim strSQL As String = "SELECT Id, Password FROM MBUser WHERE Username=@Username"
+      Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn, CommandType.Text, strSQL, New SqlParameter("@Username", If(username, String.Empty)))
+      If ds.Tables(0).Rows.Count = 0 OrElse Not VerifyPassword(TryCast(ds.Tables(0).Rows(0)("Password"), String), password) Then
         Return 0
       Else
         Return ds.Tables(0).Rows(0)("Id")
       End If
 
+    End Function
+
+    ' True when password is the one this user's stored password was made from.
+    Function CheckPassword(ByVal password As String) As Boolean
+      Return VerifyPassword(mPassword, password)
+    End Function
+
+    ' A password is stored as base64(salt):base64(hash), 10000 iterations, as the Tablet client
+    ' keeps its own. A stored value not of that form is an earlier plain one, compared as it is.
+    Private Shared Function HashPassword(ByVal password As String) As String
+      Using kdf As New Rfc2898DeriveBytes(If(password, String.Empty), 16, 10000)
+        Return Convert.ToBase64String(kdf.Salt) & ":" & Convert.ToBase64String(kdf.GetBytes(20))
+      End Using
+    End Function
+
+    Private Shared Function VerifyPassword(ByVal stored As String, ByVal password As String) As Boolean
+      Dim parts() As String = If(stored, String.Empty).Split(":"c)
+      If parts.Length <> 2 Then Return String.Equals(stored, If(password, String.Empty))
+      Try
+        Using kdf As New Rfc2898DeriveBytes(If(password, String.Empty), Convert.FromBase64String(parts(0)), 10000)
+          Return Convert.ToBase64String(kdf.GetBytes(20)) = parts(1)
+        End Using
+      Catch ex As FormatException
+        Return String.Equals(stored, password)
+      Catch ex As ArgumentException
+        Return String.Equals(stored, password)
+      End Try
     End Function
 
     Function NameIsTaken(username As String)
@@ -172,7 +200,7 @@ Namespace BusinessObjects
         Return mPassword
       End Get
       Set(ByVal Value As String)
-        mPassword = Value
+        mPassword = HashPassword(Value)
       End Set
     End Property
     Public Property RoleId() As Integer
