@@ -22,12 +22,12 @@ namespace PrtSystemInput
                 // '=' adds nothing.
                 foreach(string s2 in stringArray2){
                     if(!fValue){
-                        outKey = s2.Trim();
+                        outKey = System.Net.WebUtility.UrlDecode(s2.Trim());
                         fValue = true;
                     }else{
                         fValue = false;
                         // A repeated key keeps every value instead of replacing the earlier one.
-                        request_nvp.Add(outKey, s2.ToString());
+                        request_nvp.Add(outKey, System.Net.WebUtility.UrlDecode(s2.ToString()));
                     }
                 }
             }

@@ -20,11 +20,12 @@ namespace ZalsaNor {
 		foreach (string param in encoded_string_params) {
 			param_pair = param.Split('=');
 			
+			// The toggle starts again at each pair, so "a=1&b=2" gives a→1, b→2, and a piece
+			// without '=' adds nothing.
+			use_param_name = false;
 			foreach (string p_value in param_pair) {
-				// The toggle alternates across all pieces rather than resetting per pair, so
-				// "a=1&b=2" gives a→1, b→2.
 				if (use_param_name == false) {
-					param_name = p_value.Trim();
+					param_name = System.Net.WebUtility.UrlDecode (p_value.Trim ());
 					use_param_name = true;
 				} else {
 					use_param_name = false;

@@ -211,8 +211,8 @@ namespace pwhcomp
 
 				string qcode = "";
 				string template = "";
-				// A missing or unreadable template.cs is reported, and the method then returns an
-				// empty string. Main writes that empty string as the output file.
+				// A missing or unreadable template.cs is reported, and the error then ends the run,
+				// so Main writes no output file.
 				try{
 					// This section will read default template file.
 					StreamReader sr = new StreamReader("template.cs");
@@ -280,6 +280,7 @@ namespace pwhcomp
 				catch (Exception e){
 					Console.WriteLine("The file could not be read:");
 					Console.WriteLine(e.Message);
+					throw;
 				}			
 
 				return(template);

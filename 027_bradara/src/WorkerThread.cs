@@ -93,6 +93,8 @@ namespace bradara
 		//processes request
 		public void ProcessMessage(string buffer)
 		{
+			// the request's HTTP version, also for an answer to a request that fails
+			string httpver = "HTTP/1.1";
 
 			//processMessage now does all of the work instead of getMessage
 			try
@@ -115,9 +117,9 @@ namespace bradara
 				// processing POST and GET Requests
 				if(buffer.Substring(0,4) == "POST")
 				{	
-					// returns just the query s
+					// returns the query string of the address joined with the posted one
 					queryString = QueryStringProcess(buffer);
-					queryString = ProcessPost(buffer);
+					queryString = QueryPostStringReturnSingle(queryString, ProcessPost(buffer));
 					buffer = QueryStringCut(buffer);
 					debugging = 4;
 
@@ -132,7 +134,7 @@ namespace bradara
 				};
 
 				index = buffer.IndexOf("HTTP",1);
-				string httpver = buffer.Substring(index,8);
+				httpver = buffer.Substring(index,8);
 				
 				phyloc = buffer.Substring(0,index-1);
 
@@ -165,7 +167,8 @@ namespace bradara
 
 				// This is important - it's reversing the slashes.
 				phyloc = phyloc.Replace("/","\\");
-				string loc = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
+				// the server's folder, unless it was started with another physical directory
+				string loc = physicalDirectory != "" ? physicalDirectory : System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
 
 				Resource resourceObj = new Resource(physicalDirectory+phyloc,filename);
 				
@@ -183,6 +186,7 @@ namespace bradara
 					fs = new FileStream(filePath, FileMode.Open, FileAccess.Read);
 					BinaryReader reader = new BinaryReader(fs);
 					byte[] buf = reader.ReadBytes(Convert.ToInt32(fs.Length));
+					reader.Close();
 					SendToBrowser(httpver,resourceObj.getMimeType(),buf.Length,"200 OK",buf);
 				}
 				else
@@ -224,11 +228,18 @@ namespace bradara
 					}
 					catch(Exception exception)
 					{
+						// a page without its assembly is not found; one that fails is an error
+						string status = asm == null ? "404 Not Found" : "500 Internal Server Error";
+						byte[] buf = System.Text.Encoding.UTF8.GetBytes(status);
+						SendToBrowser(httpver,"text/html",buf.Length,status,buf);
 					}
 				}
 			}
 			catch(Exception exception)
 			{
+				// a file that is missing, or outside the server's folder, is not found
+				byte[] buf = System.Text.Encoding.UTF8.GetBytes("404 Not Found");
+				SendToBrowser(httpver,"text/html",buf.Length,"404 Not Found",buf);
 			}
 		}
 		//checks that a path resolves to a location within the given folder

@@ -61,7 +61,7 @@ namespace bradara
                     WorkerThread clientStart = new WorkerThread(client, physicalDirectory);
                 }
                 catch (Exception)
-                { }
+                { client.Close(); }
 			}
             public static string ByteToString(byte[] array)
             {

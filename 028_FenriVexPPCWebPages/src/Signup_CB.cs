@@ -93,7 +93,7 @@ namespace FenriVex.PPC.WebPages
 				datacomplete = Request.Form("datacomplete");            
                 
 				DateTime date_time_created;
-				date_time_created = new DateTime();
+				date_time_created = DateTime.Now;
 
 				// MZ_BusObjects.dll is looked up in the same directory as this assembly.
 				string Ex = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);

@@ -4,6 +4,14 @@ Imports Xunit
 
 Public Class SetupTests
 
+    ' The device's config files, which name the database password, where the setups read them.
+    Shared Sub New()
+        For Each f As String() In {New String() {"config.xml", "/Program Files/MB_PPC/"}, New String() {"MZ_config.xml", "/Program Files/bradara/FenriVex/"}}
+            Directory.CreateDirectory(f(1))
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, f(0)), f(1) & f(0), True)
+        Next
+    End Sub
+
     ' Points a class's shared database path at a new file in an empty folder.
     Private Shared Function UseEmptyFolder(ByVal t As Type) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
@@ -20,6 +28,10 @@ Public Class SetupTests
         Assert.False(util.CheckInitialized())
         Assert.True(util.InitializeDB())
         Assert.True(util.CheckInitialized())
+
+        ' The table already there: the setup removes the file and reports failure.
+        Assert.False(util.InitializeDB())
+        Assert.False(util.CheckInitialized())
     End Sub
 
     <Fact>

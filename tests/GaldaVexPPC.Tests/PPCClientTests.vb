@@ -50,6 +50,9 @@ Public Class PPCClientTests
         u.SaveSecurityData("u" & Tag, "pw" & Tag)
         Assert.True(u.LoginLocal("u" & Tag, "pw" & Tag))
         Assert.False(u.LoginLocal("u" & Tag, "wrong"))
+        ' The device keeps the password only as a hash.
+        Dim kept As Object = GaldaVex.PPC.DataAccessObjects.SqlCEHelper.ExecuteDataset(u.GetStrConn(), "SELECT pwd FROM Security WHERE username='u" & Tag & "'").Tables(0).Rows(0)(0)
+        Assert.NotEqual("pw" & Tag, kept)
     End Sub
 
     <Fact>
@@ -63,6 +66,36 @@ Public Class PPCClientTests
         Assert.Equal("2.5", stored.Longitude)
         Assert.Equal("7.0", stored.Samples.Cast(Of Sample).Single(Function(x) x.Notes = "seed " & Tag).pH)
         Assert.Contains(New WaterSource().GetWaterSourceList().ToArray(), Function(w) CType(w, WaterSource).Id = SourceId)
+
+        ' With the service out of reach, the list stays empty and Download is not offered, so the
+        ' local data stays.
+        Dim config As String = File.ReadAllText("/Program Files/MB_PPC/config.xml")
+        File.WriteAllText("/Program Files/MB_PPC/config.xml", config.Replace("http://localhost/", "http://127.0.0.1:9/"))
+        Try
+            Dim offline As New frmDownload(New Form)
+            Assert.NotEmpty(Click(offline, "frmListLocations_Load"))
+            Assert.False(Ctl(offline, "cmdSave").Enabled)
+        Finally
+            File.WriteAllText("/Program Files/MB_PPC/config.xml", config)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SampleDetailsCloseBackToTheWaterSource()
+        Dim sample As Sample = NewSample("details " & Tag)
+        Dim list As New frmWaterSource(New Form, SourceId)
+        list.Show()
+        CType(Ctl(list, "lstSamples"), ListBox).SelectedValue = sample.Id
+        Click(list, "cmdViewDetails_Click_1")
+        Dim details As Form = Application.OpenForms.OfType(Of frmSampleDetails)().Single()
+        Assert.Equal("details " & Tag, Ctl(details, "txtNotes").Text)
+        Click(details, "cmdClose_Click")
+        ' The details form is done with; the water source shows again in a form of its own.
+        Assert.True(details.IsDisposed)
+        For Each f As Form In Application.OpenForms.OfType(Of frmWaterSource)().ToArray()
+            f.Close()
+        Next
+        sample.Delete()
     End Sub
 
     <Fact>

@@ -30,7 +30,10 @@ public class PageTests
     [Fact]
     public void SignupStoresTheProspectInTheDeviceDatabase()
     {
-        // The device database in a new folder, made by the setup program.
+        // The device database in a new folder, made by the setup program, with the device's
+        // MZ_config.xml (which names its password) where the start command lays it.
+        Directory.CreateDirectory("/Program Files/bradara/FenriVex");
+        File.Copy(Path.Combine(Bin, "MZ_config.xml"), "/Program Files/bradara/FenriVex/MZ_config.xml", true);
         string db = Path.Combine(NewFolder(), "mz_db.sdf");
         foreach (Type t in new[] { typeof(FenriVex.PPC.Setup.MZ_Util), typeof(FenriVex.PPC.BusinessObjects.MZ_Util) })
             t.GetField("db", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, db);
@@ -44,6 +47,7 @@ public class PageTests
         Assert.Equal("O'Lee", row["LastName"]);
         Assert.Equal("a@b.com", row["EmailAddress"]);
         Assert.Equal("American Express", row["CreditCard"]);
+        Assert.True(Math.Abs((DateTime.Now - Convert.ToDateTime(row["LastUpdateDate"])).TotalMinutes) < 5);
     }
 
     [Fact]
@@ -94,6 +98,23 @@ public class PageTests
                 var web = new WebClient();
                 Assert.Equal("GIF", web.DownloadString("http://127.0.0.1:8080/images/a.gif"));
                 Assert.Equal("image/gif", web.ResponseHeaders["Content-Type"]);
+                Assert.Equal("GIF", web.DownloadString("http://127.0.0.1:8080/images/a.gif"));
+                // The file is read and let go: the server holds it open no longer.
+                var fds = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + server.Id + "/fd") { UseShellExecute = false, RedirectStandardOutput = true });
+                Assert.DoesNotContain("a.gif", fds.StandardOutput.ReadToEnd());
+
+                // A missing file or page is answered as not found.
+                foreach (string missing in new[] { "images/b.gif", "Goodbye.pwh" })
+                {
+                    var get = (HttpWebRequest)WebRequest.Create("http://127.0.0.1:8080/" + missing);
+                    get.Timeout = 10000;
+                    var error = Assert.Throws<WebException>(() => get.GetResponse());
+                    Assert.Equal(HttpStatusCode.NotFound, ((HttpWebResponse)error.Response).StatusCode);
+                }
+
+                // A form posted to an address with a query string: the page sees both.
+                web.Headers[HttpRequestHeader.ContentType] = "application/x-www-form-urlencoded";
+                Assert.Contains("Hello Ann Li!!!!", web.UploadString("http://127.0.0.1:8080/HelloWorld.pwh?lastname=Li", "firstname=Ann"));
 
                 // A form whose body arrives after its headers, as a browser may send it.
                 using (var client = new TcpClient("127.0.0.1", 8080))

@@ -1,3 +1,4 @@
+Imports System.Security.Cryptography
 Imports System.Xml
 Imports GaldaVex.PPC.DataAccessObjects
 
@@ -10,8 +11,11 @@ Public Class Util
         Return db
     End Function
 
+    ' The database's password is the DB_PASSWORD setting of the device's config.xml.
     Public Function GetStrConn() As String
-        Return "Data Source=" & db & ";password=test"
+        Dim xmlDoc As New XmlDocument()
+        xmlDoc.Load("\Program Files\MB_PPC\config.xml")
+        Return "Data Source=" & db & ";password=" & xmlDoc.DocumentElement("DB_PASSWORD").InnerText
     End Function
 
     Public Function GetURL() As String
@@ -78,6 +82,7 @@ Public Class Util
 
         strSQL = "DELETE FROM WaterSource"
         SqlCEHelper.ExecuteCommand(Me.GetStrConn, strSQL)
+        ret = True
         Return ret
     End Function
 
@@ -101,12 +106,34 @@ Public Class Util
             Dim row As DataRow
             row = ds.Tables(0).Rows(0)
 
-            If row.Item("Pwd") = pwd Then
+            If VerifyPassword(Convert.ToString(row.Item("Pwd")), pwd) Then
                 Return True
             Else
                 Return False
             End If
         End If
+    End Function
+
+    ' A password is kept as base64(salt):base64(hash), 10000 iterations, as the Tablet client
+    ' keeps its own. A stored value not of that form is an earlier plain one, compared as it is.
+    Private Function HashPassword(ByVal pwd As String) As String
+        Using kdf As New Rfc2898DeriveBytes(If(pwd, String.Empty), 16, 10000)
+            Return Convert.ToBase64String(kdf.Salt) & ":" & Convert.ToBase64String(kdf.GetBytes(20))
+        End Using
+    End Function
+
+    Private Function VerifyPassword(ByVal stored As String, ByVal pwd As String) As Boolean
+        Dim parts() As String = If(stored, String.Empty).Split(":"c)
+        If parts.Length <> 2 Then Return String.Equals(stored, If(pwd, String.Empty))
+        Try
+            Using kdf As New Rfc2898DeriveBytes(If(pwd, String.Empty), Convert.FromBase64String(parts(0)), 10000)
+                Return Convert.ToBase64String(kdf.GetBytes(20)) = parts(1)
+            End Using
+        Catch ex As FormatException
+            Return String.Equals(stored, pwd)
+        Catch ex As ArgumentException
+            Return String.Equals(stored, pwd)
+        End Try
     End Function
 
     Public Function SaveSecurityData(ByVal username As String, ByVal pwd As String) As Boolean
@@ -118,15 +145,15 @@ Public Class Util
         ds = SqlCEHelper.ExecuteDataset(Me.GetStrConn, strSQL)
 
         If ds.Tables(0).Rows.Count = 0 Then
-            strSQL = "INSERT INTO Security (Username, Pwd) VALUES ('" & Replace(username, "'", "''") & "', '" & Replace(pwd, "'", "''") & "')"
+            strSQL = "INSERT INTO Security (Username, Pwd) VALUES ('" & Replace(username, "'", "''") & "', '" & HashPassword(pwd) & "')"
             SqlCEHelper.ExecuteCommand(Me.GetStrConn, strSQL)
         Else
-            'there is an entry so check if the pwd changed
+            'there is an entry so check if the pwd changed, or is not yet kept as a hash
             Dim row As DataRow
             row = ds.Tables(0).Rows(0)
 
-            If row.Item("Pwd") <> pwd Then
-                strSQL = "UPDATE Security set Pwd='" & Replace(pwd, "'", "''") & "' WHERE Username='" & Replace(username, "'", "''") & "'"
+            If Not VerifyPassword(Convert.ToString(row.Item("Pwd")), pwd) OrElse Convert.ToString(row.Item("Pwd")).Split(":"c).Length <> 2 Then
+                strSQL = "UPDATE Security set Pwd='" & HashPassword(pwd) & "' WHERE Username='" & Replace(username, "'", "''") & "'"
                 SqlCEHelper.ExecuteCommand(Me.GetStrConn, strSQL)
             End If
         End If

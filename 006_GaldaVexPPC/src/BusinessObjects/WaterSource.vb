@@ -8,7 +8,7 @@ Public Class WaterSource
     Private mLocation As String = String.Empty
     Private mLatitude As String = String.Empty
     Private mLongitude As String = String.Empty
-    Private mSamples As ArrayList
+    Private mSamples As New ArrayList
 
     Public Property Id() As Integer
         Get

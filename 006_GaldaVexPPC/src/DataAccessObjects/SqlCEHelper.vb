@@ -18,12 +18,14 @@ Public NotInheritable Class SqlCEHelper
     Public Shared Function CreateDB(ByVal db As String) As Boolean
         Dim cmd As SqlCeCommand
         Dim ceConn As SqlCeConnection
+        Dim ceEngine As New SqlCeEngine(db)
         Try
-            Dim ceEngine As New SqlCeEngine(db)
             ceEngine.CreateDatabase()
             ceEngine.Dispose()
         Catch e As SqlCeException
             Throw New Exception(e.Errors(0).Message)
+        Finally
+            ceEngine.Dispose()
         End Try
     End Function
 
@@ -45,6 +47,8 @@ Public NotInheritable Class SqlCEHelper
             ceConn.Close()
         Catch e As SqlCeException
             Throw New Exception(e.Errors(0).Message)
+        Finally
+            If Not ceConn Is Nothing Then ceConn.Close()
         End Try
     End Function
 
@@ -65,6 +69,8 @@ Public NotInheritable Class SqlCEHelper
             Return ds
         Catch e As SqlCeException
             Throw New Exception(e.Errors(0).Message)
+        Finally
+            If Not ceConn Is Nothing Then ceConn.Close()
         End Try
     End Function
 
@@ -82,6 +88,8 @@ Public NotInheritable Class SqlCEHelper
             ceConn.Close()
         Catch e As SqlCeException
             Throw New Exception(e.Errors(0).Message)
+        Finally
+            If Not ceConn Is Nothing Then ceConn.Close()
         End Try
         Return aVal
     End Function

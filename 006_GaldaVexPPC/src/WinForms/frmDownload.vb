@@ -109,7 +109,8 @@ Public Class frmDownload
             Me.firstForm.Hide()
         Catch ex As Exception
             MsgBox(ex.Message)
-
+            ' Without the whole list there is nothing to save over the local data.
+            cmdSave.Enabled = False
         End Try
 
     End Sub

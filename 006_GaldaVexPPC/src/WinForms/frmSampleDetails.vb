@@ -76,13 +76,15 @@ Public Class frmSampleDetails
     End Sub
 
     ''' <summary>
-    ''' This opens a fresh screen for the same water source and passes this form as its caller.
+    ''' This opens a fresh screen for the same water source and passes this form as its caller,
+    ''' then closes this one.
     ''' </summary>
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Cursor.Current = Cursors.WaitCursor
         Dim frmNext As frmWaterSource
         frmNext = New frmWaterSource(Me, currentWaterSourceId)
         frmNext.Show()
+        Me.Close()
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSave.Click
@@ -106,6 +108,7 @@ Public Class frmSampleDetails
         Dim frmNext As frmWaterSource
         frmNext = New frmWaterSource(Me, currentWaterSourceId)
         frmNext.Show()
+        Me.Close()
     End Sub
 
     Private Sub mnuItemFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuItemFileExit.Click

@@ -156,6 +156,8 @@ Namespace WinForms
             Dim sampleId As Integer
             Dim frm As Form
 
+            ' With no sample chosen there are no details to show; a sample id of 0 would add one.
+            If lstSamples.SelectedValue Is Nothing Then Exit Sub
             Cursor.Current = Cursors.WaitCursor
 
             waterSourceId = CInt(cboWaterSources.SelectedValue)

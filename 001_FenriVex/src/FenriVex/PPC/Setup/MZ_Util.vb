@@ -10,8 +10,13 @@ Public Class MZ_Util
     Public Function GetDBName() As String
         Return db
     End Function
+    ''' <summary>
+    ''' The password is the DB_PASSWORD setting of MZ_config.xml, beside the database.
+    ''' </summary>
     Public Function GetStrConn() As String
-        Return "Data Source=" & db & ";password=test"
+        Dim doc As New Xml.XmlDocument()
+        doc.Load("\Program Files\bradara\FenriVex\MZ_config.xml")
+        Return "Data Source=" & db & ";password=" & doc.DocumentElement("DB_PASSWORD").InnerText
     End Function
     Public Function CheckInitialized() As Boolean
         Dim objMZ As New MZ_Util
@@ -45,7 +50,7 @@ Public Class MZ_Util
             SqlCEHelper.ExecuteCommand(objMZ.GetStrConn, strCreateProspectTable)
 
 
-        Catch ex As SqlCeException
+        Catch ex As Exception
             SqlCEHelper.DeleteDB(Me.GetDBName())
             Return False
         End Try

@@ -33,15 +33,17 @@ Public NotInheritable Class SqlCEHelper
 
         ' The argument is a full connection string, not a path. Callers check DBExists first
         ' because creating over an existing file fails.
+        Dim engine As New System.Data.SqlServerCe.SqlCeEngine(db)
         Try
 
             ' Create an instance of the Engine
-            Dim engine As New System.Data.SqlServerCe.SqlCeEngine(db)
             engine.CreateDatabase()
             engine.Dispose()
         Catch e As SqlCeException
             ' May want to log this exception
             Throw New Exception(e.Errors.Item(0).Message)
+        Finally
+            engine.Dispose()
         End Try
 
     End Function
@@ -68,9 +70,9 @@ Public NotInheritable Class SqlCEHelper
 
         ' A SqlCeException comes out as a plain Exception carrying only the first error's message.
         ' No value is returned.
+        Dim conn As New SqlCeConnection(strConn)
         Try
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
 
             conn.Open()
             cmd.Connection = conn
@@ -83,6 +85,8 @@ Public NotInheritable Class SqlCEHelper
         Catch e As SqlCeException
             ' May want to log this exception
             Throw New Exception(e.Errors.Item(0).Message)
+        Finally
+            conn.Close()
         End Try
 
     End Function
@@ -97,10 +101,10 @@ Public NotInheritable Class SqlCEHelper
 
         Dim ds As DataSet
 
+        Dim conn As New SqlCeConnection(strConn)
         Try
 
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
             ds = New DataSet
             conn.Open()
             ' Fill puts the rows in Tables(0), which callers read directly.
@@ -113,6 +117,8 @@ Public NotInheritable Class SqlCEHelper
         Catch e As SqlCeException
             ' May want to log this exception
             Throw New Exception(e.Errors.Item(0).Message)
+        Finally
+            conn.Close()
         End Try
 
     End Function
@@ -125,9 +131,9 @@ Public NotInheritable Class SqlCEHelper
     '
     '******************************************************************
     Public Shared Function ExecuteScalar(ByVal strConn As String, ByVal strSQL As String) As Integer
+        Dim conn As New SqlCeConnection(strConn)
         Try
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
 
             conn.Open()
             cmd.Connection = conn
@@ -144,6 +150,8 @@ Public NotInheritable Class SqlCEHelper
         Catch e As SqlCeException
             ' May want to log this exception
             Throw New Exception(e.Errors.Item(0).Message)
+        Finally
+            conn.Close()
         End Try
 
     End Function

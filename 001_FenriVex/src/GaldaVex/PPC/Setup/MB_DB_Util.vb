@@ -7,7 +7,7 @@ Namespace GaldaVex.PPC.Setup
 Public Class MB_DB_Util
     Private Const strCreateSecurityTable As String = "CREATE TABLE Security( " & _
                                      "username nvarchar(50) PRIMARY KEY, " & _
-                                     "pwd nvarchar(50))"
+                                     "pwd nvarchar(100))"
     Private Const strCreateWaterSourceTable As String = "CREATE TABLE WaterSource( " & _
                                      "id int PRIMARY KEY, " & _
                                      "name nvarchar(255), " & _
@@ -39,8 +39,13 @@ Public Class MB_DB_Util
     Public Function GetDBName() As String
         Return db
     End Function
+    ''' <summary>
+    ''' The password is the DB_PASSWORD setting of the device's config.xml, beside the database.
+    ''' </summary>
     Public Function GetStrConn() As String
-        Return "Data Source=" & db & ";password=test"
+        Dim xmlDoc As New Xml.XmlDocument()
+        xmlDoc.Load("\Program Files\MB_PPC\config.xml")
+        Return "Data Source=" & db & ";password=" & xmlDoc.DocumentElement("DB_PASSWORD").InnerText
     End Function
     Public Function CheckInitialized() As Boolean
         Dim dbu As New MB_DB_Util

@@ -31,14 +31,16 @@ Public NotInheritable Class SqlCEHelper
     ''' Takes a full connection string, unlike DBExists and DeleteDB, which take a file path.
     ''' </summary>
     Public Shared Function CreateDB(ByVal db As String) As Boolean
+        Dim eng As New SqlCeEngine(db)
         Try
-            Dim eng As New SqlCeEngine(db)
             eng.CreateDatabase()
             eng.Dispose()
         Catch ex As SqlCeException
             ' Only the first error's message is kept, so callers see a plain Exception rather than
             ' SqlCeException.
             Throw New Exception(ex.Errors(0).Message)
+        Finally
+            eng.Dispose()
         End Try
     End Function
 
@@ -53,9 +55,9 @@ Public NotInheritable Class SqlCEHelper
     ''' </summary>
     Public Shared Function ExecuteCommand(ByVal strConn As String, ByVal strSQL As String)
 
+        Dim conn As New SqlCeConnection(strConn)
         Try
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
 
             conn.Open()
             cmd.Connection = conn
@@ -65,14 +67,16 @@ Public NotInheritable Class SqlCEHelper
             conn.Close()
         Catch ex As SqlCeException
             Throw New Exception(ex.Errors(0).Message)
+        Finally
+            conn.Close()
         End Try
 
     End Function
 
     Public Shared Function ExecuteDataset(ByVal strConn As String, ByVal strSQL As String) As DataSet
+        Dim conn As New SqlCeConnection(strConn)
         Try
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
             Dim da As SqlCeDataAdapter
             Dim ds As New DataSet
 
@@ -85,13 +89,15 @@ Public NotInheritable Class SqlCEHelper
 
         Catch ex As SqlCeException
             Throw New Exception(ex.Errors(0).Message)
+        Finally
+            conn.Close()
         End Try
     End Function
     Public Shared Function ExecuteScalar(ByVal strConn As String, ByVal strSQL As String) As Integer
 
+        Dim conn As New SqlCeConnection(strConn)
         Try
             Dim cmd As New SqlCeCommand
-            Dim conn As New SqlCeConnection(strConn)
             conn.Open()
             cmd.Connection = conn
             cmd.CommandText = strSQL
@@ -104,6 +110,8 @@ Public NotInheritable Class SqlCEHelper
             Return ret
         Catch ex As SqlCeException
             Throw New Exception(ex.Errors(0).Message)
+        Finally
+            conn.Close()
         End Try
     End Function
 End Class

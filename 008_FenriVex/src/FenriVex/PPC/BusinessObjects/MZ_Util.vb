@@ -13,8 +13,13 @@ Namespace FenriVex.PPC.BusinessObjects
         Public Function GetDBName() As String
             Return db
         End Function
+        ''' <summary>
+        ''' The password is the DB_PASSWORD setting of MZ_config.xml, beside the database.
+        ''' </summary>
         Public Function GetStrConn() As String
-            Return "Data Source=" & db & ";password=test"
+            Dim configdoc As New Xml.XmlDocument
+            configdoc.Load("\Program Files\bradara\FenriVex\MZ_config.xml")
+            Return "Data Source=" & db & ";password=" & configdoc.DocumentElement("DB_PASSWORD").InnerText
         End Function
         ''' <summary>
         ''' Always returns the same fixed endpoint. Callers assign it over the proxy's default Url.
@@ -70,16 +75,20 @@ Namespace FenriVex.PPC.BusinessObjects
             End If
         End Function
         ''' <summary>
-        ''' Only Prospect rows are removed, so Location, Rack and ItemType keep their rows. With no
-        ''' Return, the result is always False.
+        ''' Removes the Prospect rows and the Location, Rack and ItemType rows that a download
+        ''' inserts again.
         ''' </summary>
         Public Function CleanDatabase() As Boolean
             Dim strsql As String = "DELETE FROM Prospect"
             SqlCEHelper.ExecuteCommand(GetStrConn, strsql)
+            For Each table As String In New String() {"Rack", "Location", "ItemType"}
+                SqlCEHelper.ExecuteCommand(GetStrConn, "DELETE FROM " & table)
+            Next
+            Return True
         End Function
         ''' <summary>
         ''' Both service calls finish before anything local is deleted. If either call throws, the
-        ''' Prospect table is left as it was.
+        ''' tables are left as they were.
         ''' </summary>
         Public Function DownloadData() As Boolean
 
@@ -92,8 +101,8 @@ Namespace FenriVex.PPC.BusinessObjects
             Dim optionNode As Xml.XmlNode
             Dim optionsList As Xml.XmlNodeList
 
-            ' Prospect is emptied before parsing starts. Malformed XML later on still leaves it
-            ' empty.
+            ' The tables are emptied before parsing starts. Malformed XML later on still leaves
+            ' them empty.
             CleanDatabase()
 
             doc.LoadXml(itemtypes)
@@ -233,13 +242,13 @@ Namespace FenriVex.PPC.BusinessObjects
         End Function
 
         ''' <summary>
-        ''' Next temporary Id is one below the smallest Item Id, capped at -1. For example, a
-        ''' minimum of 5 gives 4, capped to -1. A minimum of -3 gives -4. An empty Item table gives
-        ''' -1.
+        ''' Next temporary Id is one below the smallest Prospect Id, capped at -1. For example, a
+        ''' minimum of 5 gives 4, capped to -1. A minimum of -3 gives -4. An empty Prospect table
+        ''' gives -1.
         ''' </summary>
         Public Function GetTempId() As Integer
             Dim util As New MZ_Util
-            Dim strsql As String = "SELECT MIN(Id) as TempId from Item"
+            Dim strsql As String = "SELECT MIN(Id) as TempId from Prospect"
             Dim ds As DataSet = SqlCEHelper.ExecuteDataset(util.GetStrConn, strsql)
             Dim dr As DataRow = ds.Tables(0).Rows(0)
             Dim tempId As Integer

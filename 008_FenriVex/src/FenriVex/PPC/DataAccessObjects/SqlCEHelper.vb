@@ -26,22 +26,25 @@ Namespace FenriVex.PPC.DataAccessObjects
         ''' The argument is handed to SqlCeEngine, which reads it as a connection string.
         ''' </summary>
         Public Shared Function CreateDB(ByVal db As String) As Boolean
+            Dim engine As New SqlCeEngine(db)
             Try
-                Dim engine As New SqlCeEngine(db)
                 engine.CreateDatabase()
                 engine.Dispose()
+                Return True
             Catch ex As SqlCeException
                 ' Only the first error in the collection survives the rethrow.
                 Throw New Exception(ex.Errors(0).Message)
+            Finally
+                engine.Dispose()
             End Try
         End Function
         Public Shared Function DeleteDB(ByVal db As String) As Boolean
             System.IO.File.Delete(db)
         End Function
         Public Shared Function ExecuteCommand(ByVal strConn As String, ByVal strSQL As String)
+            Dim conn As New SqlCeConnection(strConn)
             Try
                 Dim cmd As New SqlCeCommand
-                Dim conn As New SqlCeConnection(strConn)
                 conn.Open()
                 cmd.Connection = conn
                 cmd.CommandText = strSQL
@@ -49,6 +52,8 @@ Namespace FenriVex.PPC.DataAccessObjects
                 conn.Close()
             Catch ex As SqlCeException
                 Throw New Exception(ex.Errors(0).Message)
+            Finally
+                conn.Close()
             End Try
         End Function
         ''' <summary>
@@ -56,9 +61,9 @@ Namespace FenriVex.PPC.DataAccessObjects
         ''' than NULL, while DBNull.Value still passes through as NULL.
         ''' </summary>
         Public Shared Function ExecuteCommand(ByVal strConn As String, ByVal strSQL As String, ByVal ParamArray params() As SqlCeParameter)
+            Dim conn As New SqlCeConnection(strConn)
             Try
                 Dim cmd As New SqlCeCommand
-                Dim conn As New SqlCeConnection(strConn)
                 conn.Open()
                 cmd.Connection = conn
                 cmd.CommandText = strSQL
@@ -70,15 +75,17 @@ Namespace FenriVex.PPC.DataAccessObjects
                 conn.Close()
             Catch ex As SqlCeException
                 Throw New Exception(ex.Errors(0).Message)
+            Finally
+                conn.Close()
             End Try
         End Function
         ''' <summary>
         ''' The adapter fills one table per result set, so callers read Tables(0).
         ''' </summary>
         Public Shared Function ExecuteDataset(ByVal strConn As String, ByVal strSQL As String) As DataSet
+            Dim conn As New SqlCeConnection(strConn)
             Try
                 Dim cmd As New SqlCeCommand
-                Dim conn As New SqlCeConnection(strConn)
                 Dim ds As New DataSet
                 Dim da As SqlCeDataAdapter
                 conn.Open()
@@ -89,6 +96,8 @@ Namespace FenriVex.PPC.DataAccessObjects
                 Return ds
             Catch ex As SqlCeException
                 Throw New Exception(ex.Errors(0).Message)
+            Finally
+                conn.Close()
             End Try
         End Function
         ''' <summary>
@@ -96,9 +105,9 @@ Namespace FenriVex.PPC.DataAccessObjects
         ''' conversion propagates unchanged.
         ''' </summary>
         Public Shared Function ExecuteScalar(ByVal strConn As String, ByVal strSQL As String) As Integer
+            Dim conn As New SqlCeConnection(strConn)
             Try
                 Dim cmd As New SqlCeCommand
-                Dim conn As New SqlCeConnection(strConn)
                 conn.Open()
                 cmd.Connection = conn
                 cmd.CommandText = strSQL
@@ -107,6 +116,8 @@ Namespace FenriVex.PPC.DataAccessObjects
                 Return retval
             Catch ex As SqlCeException
                 Throw New Exception(ex.Errors(0).Message)
+            Finally
+                conn.Close()
             End Try
         End Function
     End Class

@@ -28,9 +28,11 @@ Namespace FenriVex.PPC.BusinessObjects
             Return db
         End Function
 
+        ' The password is the DB_PASSWORD setting of MZ_config.xml, beside the database.
         Public Function GetStrConn() As String
-
-            Return "Data Source=" & db & ";password=test"
+            Dim doc As New XmlDocument()
+            doc.Load("\Program Files\bradara\FenriVex\MZ_config.xml")
+            Return "Data Source=" & db & ";password=" & doc.DocumentElement("DB_PASSWORD").InnerText
 
 
         End Function

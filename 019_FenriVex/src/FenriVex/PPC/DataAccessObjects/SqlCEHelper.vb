@@ -43,9 +43,9 @@ Namespace FenriVex.PPC.DataAccessObjects
 
         Public Shared Function CreateDB(ByVal db As String) As Boolean
 
+            Dim en As New SqlCeEngine(db)
             Try
 
-                Dim en As New SqlCeEngine(db)
 
                 en.CreateDatabase()
 
@@ -57,6 +57,8 @@ Namespace FenriVex.PPC.DataAccessObjects
                 ' collection are dropped.
                 Throw New Exception(sqlceEx.Errors(0).Message)
 
+            Finally
+                en.Dispose()
             End Try
 
 
@@ -74,11 +76,11 @@ Namespace FenriVex.PPC.DataAccessObjects
 
         Public Shared Function ExecuteCommand(ByVal strConn As String, ByVal strSQL As String)
 
+            Dim cn As New SqlCeConnection(strConn)
             Try
 
                 Dim sqlcmd As New SqlCeCommand
 
-                Dim cn As New SqlCeConnection(strConn)
 
                 cn.Open()
 
@@ -94,6 +96,8 @@ Namespace FenriVex.PPC.DataAccessObjects
 
                 Throw New Exception(sqlceEx.Errors(0).Message)
 
+            Finally
+                cn.Close()
             End Try
 
         End Function
@@ -102,11 +106,11 @@ Namespace FenriVex.PPC.DataAccessObjects
 
         Public Shared Function ExecuteDataset(ByVal strConn As String, ByVal strSQL As String) As DataSet
 
+            Dim cn As New SqlCeConnection(strConn)
             Try
 
                 Dim sqlcmd As New SqlCeCommand
 
-                Dim cn As New SqlCeConnection(strConn)
 
                 Dim da As SqlCeDataAdapter
 
@@ -128,6 +132,8 @@ Namespace FenriVex.PPC.DataAccessObjects
 
                 Throw New Exception(sqlceEx.Errors(0).Message)
 
+            Finally
+                cn.Close()
             End Try
 
         End Function
@@ -136,11 +142,11 @@ Namespace FenriVex.PPC.DataAccessObjects
 
         Public Shared Function ExecuteScalar(ByVal strConn As String, ByVal strSQL As String) As Integer
 
+            Dim cn As New SqlCeConnection(strConn)
             Try
 
                 Dim sqlcmd As New SqlCeCommand
 
-                Dim cn As New SqlCeConnection(strConn)
 
                 cn.Open()
 
@@ -159,6 +165,8 @@ Namespace FenriVex.PPC.DataAccessObjects
 
                 Throw New Exception(sqlceEx.Errors(0).Message)
 
+            Finally
+                cn.Close()
             End Try
 
         End Function
