@@ -1,4 +1,8 @@
+Imports System.Collections.Specialized
+Imports System.Configuration
 Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports System.Xml
 Imports GaldaVex.Tablet.BusinessObjects
 Imports Microsoft.Ink
@@ -59,6 +63,42 @@ Public Class TabletTests
         Assert.Equal(image, local.ImageFile)
         Assert.Equal(notes, CType(local.Samples(0), Sample).ImageNotes)
         Assert.Equal("6.8", CType(local.Samples(0), Sample).pH)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadFormOutOfReachOffersNoSave()
+        ' The service's address, as the client reads it once a proxy is made (see the
+        ' .vbproj), pointed where nothing answers.
+        Dim proxy As New Global.Server.MB_WS()
+        Dim settings As NameValueCollection = ConfigurationSettings.AppSettings
+        GetType(NameObjectCollectionBase).GetProperty("IsReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(settings, False)
+        Dim url As String = settings("URL")
+        settings("URL") = "http://127.0.0.1:9/MB_WebServices/MB_WS.asmx"
+        Try
+            Dim form As New GaldaVex.Tablet.WinForms.frmDownload(New Form)
+            Assert.NotEmpty(Click(form, "frmListLocations_Load"))
+            Assert.False(Ctl(form, "cmdSave").Enabled)
+        Finally
+            settings("URL") = url
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UploadFormWithNoNewSamplesBringsTheServersData()
+        Dim wsId As Integer = ServerInsert("INSERT INTO WaterSource (Name) VALUES ('Lake')")
+        Dim sId As Integer = ServerInsert("INSERT INTO Sample (WaterSourceId, SampleDate, Notes) VALUES (@w, '5/6/2024', 'reeds')", New SqlParameter("@w", wsId))
+        Call New Util().CleanDatabase()
+        Dim form As New GaldaVex.Tablet.WinForms.frmUpload(New Form)
+        form.Show()
+        Assert.Contains("Data was saved. Downloading new data...", Click(form, "cmdUpload_Click"))
+        Assert.Equal("Lake", New WaterSource(wsId).Name)
+        form.Close()
+
+        ' The sample of a water source that has no image.
+        Dim details As New GaldaVex.Tablet.WinForms.frmSampleDetails(New Form, wsId, sId)
+        details.Show()
+        Assert.Equal("reeds", Ctl(details, "inkEdNotes").Text)
+        details.Close()
     End Sub
 
     <Fact>

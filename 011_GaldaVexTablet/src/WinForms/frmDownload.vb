@@ -134,7 +134,9 @@ Namespace WinForms
 
             Catch ex As Exception
                 ' Network, XML and conversion failures all end here, and the list is left unbound.
+                ' Without the whole list there is nothing to save over the local data.
                 MsgBox(ex.Message)
+                cmdSave.Enabled = False
             End Try
         End Sub
 

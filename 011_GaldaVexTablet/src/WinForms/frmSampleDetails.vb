@@ -32,21 +32,23 @@ Public Class frmSampleDetails
         ' LOAD THE BACKGROUND
         Dim oWaterSource As New WaterSource(currentWaterSourceId)
 
-        ' pull out image
+        ' pull out image; a water source without one leaves the background blank
         Dim b() As Byte = oWaterSource.ImageFile
-        ' The site's stored image bytes are written to a file named by ImageName and then read
-        ' back from it.
-        Dim fs As New System.IO.FileStream(oWaterSource.ImageName, IO.FileMode.OpenOrCreate)
-        fs.Write(b, 0, b.Length)
-        fs.Close()
+        If Not b Is Nothing Then
+            ' The site's stored image bytes are written to a file named by ImageName and then read
+            ' back from it.
+            Dim fs As New System.IO.FileStream(oWaterSource.ImageName, IO.FileMode.Create)
+            fs.Write(b, 0, b.Length)
+            fs.Close()
 
-        ' load image from file
-        fs = New System.IO.FileStream(oWaterSource.ImageName, IO.FileMode.Open)
-        Dim tmpImg As Image = Image.FromStream(fs)
-        fs.Close()
+            ' load image from file; the copy keeps no hold on the file, which is closed
+            fs = New System.IO.FileStream(oWaterSource.ImageName, IO.FileMode.Open)
+            Dim tmpImg As Image = New Bitmap(Image.FromStream(fs))
+            fs.Close()
 
-        ' assign image to inkpicture background
-        Me.pictSample.Image = tmpImg
+            ' assign image to inkpicture background
+            Me.pictSample.Image = tmpImg
+        End If
 
         ' if sample Id = 0, hide original form, otherwise populate form with info for that sample
         If currentSampleId = 0 Then

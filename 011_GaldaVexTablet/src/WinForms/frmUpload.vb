@@ -57,7 +57,7 @@ Inherits frmTemplate
         Dim xnReturnNode As XmlNode
         Dim xnSampleNode As XmlNode
         Dim xaSampleNode As XmlAttribute
-        Dim xmlDocLocal As XmlDocument
+        Dim xmlDocLocal As New XmlDocument
         Dim xmlString As String
 
 
