@@ -201,7 +201,8 @@ Partial Public Class frmCalculator
 				' operations
 				Me.btnSync.Enabled = False
 				' Both lengthy-calculation buttons stay disabled until the callback's Finally
-				' block runs, so only one background call is ever in flight.
+				' block runs (or the call fails to start), so only one background call is ever in
+				' flight.
 				Me.btnAsync.Enabled = False
 
 				' pass delegate (LengthyCalculationCallback)
@@ -224,6 +225,9 @@ Partial Public Class frmCalculator
 
 			' Display exception message
 			MsgBox(exp.Message)
+			' No call is in flight, so the buttons are offered again.
+			Me.btnSync.Enabled = True
+			Me.btnAsync.Enabled = True
 
 		End Try
 

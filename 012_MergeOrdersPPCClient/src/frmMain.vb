@@ -60,9 +60,9 @@ Public Class frmMain
         Me.cboOrders.DataSource = DSt.Tables(0)
         Me.cboOrders.DisplayMember = "OrderDate"
         Me.cboOrders.ValueMember = "Id"
-        ' Restores the order chosen before the rebind; the index must be less than the number of
-        ' Orders rows.
-        Me.cboOrders.SelectedIndex = selectedOrderIndex
+        ' Restores the order chosen before the rebind, or the last one when the list has grown
+        ' shorter; an empty list selects none.
+        Me.cboOrders.SelectedIndex = Math.Min(selectedOrderIndex, Me.cboOrders.Items.Count - 1)
         ' The selected order's Id decides which items are loaded into the grid below.
         OrderId = CInt(cboOrders.SelectedValue)
         bindingFields = False
@@ -129,6 +129,8 @@ Public Class frmMain
 
             Catch ex As SqlCeException
                 MsgBox(ex.Message)
+                ' The database that could not be set up goes, so the next start sets it up again.
+                File.Delete(strLocalDB)
             Finally
                 repl.Dispose()
             End Try
@@ -292,6 +294,8 @@ Public Class frmMain
 
         Catch ex As SqlCeException
             MsgBox(ex.Message)
+        Finally
+            If Not Conn Is Nothing Then Conn.Close()
         End Try
 
         ' This tab switch raises tabMain_SelectedIndexChanged, which rebinds the order list so the
@@ -385,10 +389,10 @@ Public Class frmMain
         End If
         Conn.Close()
 
-        ' Returns the configured seed unless this device already holds higher Ids. For example,
-        ' with IDENTITY_SEED 10000, a max Id of 10250 gives "10251" and a max Id of 40 gives
-        ' "10000".
-        If currentID > CInt(strSeed) Then
+        ' Returns the configured seed unless this device already holds that Id or higher ones. For
+        ' example, with IDENTITY_SEED 10000, a max Id of 10250 gives "10251" and a max Id of 40
+        ' gives "10000".
+        If currentID >= CInt(strSeed) Then
             Return CStr(currentID + 1)
         Else
             Return strSeed

@@ -51,9 +51,9 @@ Public Class frmMain
         Me.cboOrders.DataSource = ds.Tables(0)
         Me.cboOrders.DisplayMember = "OrderDate"
         Me.cboOrders.ValueMember = "Id"
-        ' Restores the order the user last picked. The stored index must still be inside the
-        ' refreshed list.
-        Me.cboOrders.SelectedIndex = selectedOrderIndex
+        ' Restores the order the user last picked, or the last one when the refreshed list is
+        ' shorter; an empty list selects none.
+        Me.cboOrders.SelectedIndex = Math.Min(selectedOrderIndex, Me.cboOrders.Items.Count - 1)
         ' ValueMember is "Id", so SelectedValue is the order key used in the line-item query
         ' below.
         Dim OrderId = CType(Me.cboOrders.SelectedValue, Integer)
@@ -290,6 +290,8 @@ Public Class frmMain
             conn.Close()
         Catch sEx As SqlServerCe.SqlCeException
             MsgBox(sEx.Message)
+        Finally
+            If Not conn Is Nothing Then conn.Close()
         End Try
 
         'set focus to view order tab
@@ -347,8 +349,8 @@ Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' Returns the identity seed as text for the ALTER TABLE statement. IDENTITY_SEED must hold an
-    ''' integer.
+    ''' Returns the identity seed as text for the ALTER TABLE statement: IDENTITY_SEED, or the
+    ''' highest pulled Id + 1 when that Id has reached it. IDENTITY_SEED must hold an integer.
     ''' </summary>
     Private Function GetIdentitySeed(ByVal table As String) As String
 
@@ -366,7 +368,7 @@ Public Class frmMain
             CurrMaxId = CType(ds.Tables(0).Rows(0)(0), Integer)
         End If
         conn.Close()
-        If CurrMaxId > CType(IdentitySeed, Integer) Then
+        If CurrMaxId >= CType(IdentitySeed, Integer) Then
             Return CStr(CurrMaxId + 1)
         Else
             Return IdentitySeed

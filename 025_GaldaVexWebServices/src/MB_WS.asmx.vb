@@ -186,7 +186,8 @@ Public Class MB_WS
         xmlDoc.LoadXml(sampleXML)
         Dim item As XmlNode
         Dim nodes As XmlNodeList = xmlDoc.DocumentElement.SelectNodes("Sample")
-        Dim sample As Sample
+        ' With no sample in the document, the Id returned is 0.
+        Dim sample As New Sample
 
         For Each item In nodes
 

@@ -17,6 +17,11 @@ Public Class OrdersClientTests
         For Each f As String In Directory.GetFiles(dir, "*.sdf")
             File.Delete(f)
         Next
+        Return Open(client)
+    End Function
+
+    ' The client started again, on what its last start left.
+    Private Shared Function Open(ByVal client As String) As Form
         Dim form As Form = CType(Activator.CreateInstance(Type.GetType(client & ".frmMain, " & client)), Form)
         form.Show()
         Return form
@@ -63,6 +68,49 @@ Public Class OrdersClientTests
             Assert.Contains(1, OrderIds(form))
             ' The first order's items, with their products.
             Assert.Equal(2, CType(CType(Ctl(form, "dgOrderItems"), DataGrid).DataSource, DataTable).Rows.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ' The last order, chosen on the device, is gone from the server when the device syncs.
+    <Theory>
+    <InlineData("MergeOrdersPPCClient")>
+    <InlineData("RDAOrdersPPCClient")>
+    Public Sub SyncAfterTheChosenOrderIsGoneShowsTheOrdersLeft(ByVal client As String)
+        Dim gone As Integer = 900000 + CInt(Scalar("SELECT COUNT(*) FROM Orders"))
+        Scalar("INSERT INTO Orders (Id, OrderDate) VALUES (@id, '2024-08-10 10:00:00')", gone)
+        Dim form As Form = Start(client)
+        Try
+            CType(Ctl(form, "cboOrders"), ComboBox).SelectedIndex = OrderIds(form).IndexOf(gone)
+            Scalar("DELETE FROM Orders WHERE Id = @id", gone)
+            Click(form, "mnuMainSync_Click")
+            Assert.DoesNotContain(gone, OrderIds(form))
+            Assert.Equal(OrderIds(form).Count - 1, CType(Ctl(form, "cboOrders"), ComboBox).SelectedIndex)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ' A first start whose sync fails (the publisher's database misnamed) is set up again by the
+    ' next start.
+    <Fact>
+    Public Sub FirstStartThatCannotSyncIsSetUpByTheNext()
+        Const client As String = "MergeOrdersPPCClient"
+        Dim config As String = "/Program Files/" & client & "/config.xml"
+        Start(client).Close()
+        File.WriteAllText(config, File.ReadAllText(config).Replace(">Orders</PUBLISHER_DATABASE>", ">NoOrders</PUBLISHER_DATABASE>"))
+        File.Delete("/Program Files/" & client & "/MergeOrders.sdf")
+        Dim first As Form = CType(Activator.CreateInstance(Type.GetType(client & ".frmMain, " & client)), Form)
+        Try
+            Click(first, "frmMain_Load")
+        Catch ex As Reflection.TargetInvocationException
+        End Try
+        first.Close()
+        File.WriteAllText(config, File.ReadAllText(config).Replace(">NoOrders</PUBLISHER_DATABASE>", ">Orders</PUBLISHER_DATABASE>"))
+        Dim form As Form = Open(client)
+        Try
+            Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM Orders")), OrderIds(form).Count)
         Finally
             form.Close()
         End Try
