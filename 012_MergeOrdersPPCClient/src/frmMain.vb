@@ -129,7 +129,7 @@ Public Class frmMain
 
             Catch ex As SqlCeException
                 MsgBox(ex.Message)
-                ' The database that could not be set up goes, so the next start sets it up again.
+                ' The half-made database is removed, so the next start sets it up again.
                 File.Delete(strLocalDB)
             Finally
                 repl.Dispose()
