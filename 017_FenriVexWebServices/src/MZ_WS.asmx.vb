@@ -59,27 +59,28 @@ Public Class MZ_WS
         Dim xmlProspects As XmlNodeList
         xmlProspects = objXMLDoc.DocumentElement.SelectNodes("Prospect")
 
+        ' An element left out reads as Nothing (a number as 0, DataComplete as False).
         For Each xmlProspect As XmlNode In xmlProspects
             Dim objProspect As New Prospect
             objProspect.Id = 0
-            objProspect.AccountNumber = xmlProspect.SelectSingleNode("AccountNumber").InnerText
-            objProspect.Address = xmlProspect.SelectSingleNode("Address").InnerText
-            objProspect.Apartment = xmlProspect.SelectSingleNode("Apartment").InnerText
-            objProspect.City = xmlProspect.SelectSingleNode("City").InnerText
-            objProspect.Country = xmlProspect.SelectSingleNode("Country").InnerText
-            objProspect.CreditCard = xmlProspect.SelectSingleNode("CreditCard").InnerText
-            objProspect.DataComplete = CBool(xmlProspect.SelectSingleNode("DataComplete").InnerText)
-            objProspect.DaytimePhone = xmlProspect.SelectSingleNode("DaytimePhone").InnerText
-            objProspect.EmailAddress = xmlProspect.SelectSingleNode("EmailAddress").InnerText
-            objProspect.ExpDateMonth = CInt(xmlProspect.SelectSingleNode("ExpDateMonth").InnerText)
-            objProspect.ExpDateYear = CInt(xmlProspect.SelectSingleNode("ExpDateYear").InnerText)
-            objProspect.FirstName = xmlProspect.SelectSingleNode("FirstName").InnerText
-            objProspect.GiftAmount = xmlProspect.SelectSingleNode("GiftAmount").InnerText
-            objProspect.LastName = xmlProspect.SelectSingleNode("LastName").InnerText
-            objProspect.LastUpdateDate = xmlProspect.SelectSingleNode("LastUpdateDate").InnerText
-            objProspect.MiddleInitial = xmlProspect.SelectSingleNode("MiddleInitial").InnerText
-            objProspect.State = xmlProspect.SelectSingleNode("State").InnerText
-            objProspect.Zip = xmlProspect.SelectSingleNode("Zip").InnerText
+            objProspect.AccountNumber = xmlProspect.SelectSingleNode("AccountNumber")?.InnerText
+            objProspect.Address = xmlProspect.SelectSingleNode("Address")?.InnerText
+            objProspect.Apartment = xmlProspect.SelectSingleNode("Apartment")?.InnerText
+            objProspect.City = xmlProspect.SelectSingleNode("City")?.InnerText
+            objProspect.Country = xmlProspect.SelectSingleNode("Country")?.InnerText
+            objProspect.CreditCard = xmlProspect.SelectSingleNode("CreditCard")?.InnerText
+            objProspect.DataComplete = CBool(xmlProspect.SelectSingleNode("DataComplete")?.InnerText)
+            objProspect.DaytimePhone = xmlProspect.SelectSingleNode("DaytimePhone")?.InnerText
+            objProspect.EmailAddress = xmlProspect.SelectSingleNode("EmailAddress")?.InnerText
+            objProspect.ExpDateMonth = CInt(xmlProspect.SelectSingleNode("ExpDateMonth")?.InnerText)
+            objProspect.ExpDateYear = CInt(xmlProspect.SelectSingleNode("ExpDateYear")?.InnerText)
+            objProspect.FirstName = xmlProspect.SelectSingleNode("FirstName")?.InnerText
+            objProspect.GiftAmount = xmlProspect.SelectSingleNode("GiftAmount")?.InnerText
+            objProspect.LastName = xmlProspect.SelectSingleNode("LastName")?.InnerText
+            objProspect.LastUpdateDate = xmlProspect.SelectSingleNode("LastUpdateDate")?.InnerText
+            objProspect.MiddleInitial = xmlProspect.SelectSingleNode("MiddleInitial")?.InnerText
+            objProspect.State = xmlProspect.SelectSingleNode("State")?.InnerText
+            objProspect.Zip = xmlProspect.SelectSingleNode("Zip")?.InnerText
             'Save to database here
             objProspect.Save()
         Next

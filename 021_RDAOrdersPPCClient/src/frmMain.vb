@@ -106,6 +106,9 @@ Public Class frmMain
         Dim rda As SqlServerCe.SqlCeRemoteDataAccess
         Dim conn As SqlServerCe.SqlCeConnection
         Dim cmd As SqlServerCe.SqlCeCommand
+        ' True from the pull until the seeds are set: the device's tables are dropped or not yet
+        ' whole, and its own rows were pushed before the drop.
+        Dim pulling As Boolean = False
         Try
             rda = New SqlServerCe.SqlCeRemoteDataAccess
             rda.InternetLogin = GetConfigItem("ID")
@@ -143,6 +146,7 @@ Public Class frmMain
                 conn.Close()
             End If
             'pull new data
+            pulling = True
             rda.Pull("Products", "Select * from Products", REMOTECONN, SqlServerCe.RdaTrackOption.TrackingOn, "ProductsErrors")
             rda.Pull("Orders", "Select * from Orders", REMOTECONN, SqlServerCe.RdaTrackOption.TrackingOn, "OrdersErrors")
             rda.Pull("OrderItems", "Select * from OrderItems", REMOTECONN, SqlServerCe.RdaTrackOption.TrackingOn, "OrderItemsErrors")
@@ -163,6 +167,7 @@ Public Class frmMain
             cmd.CommandText = InitIdentityOrderItemsSql
             cmd.ExecuteNonQuery()
             conn.Close()
+            pulling = False
         Catch sEx As SqlServerCe.SqlCeException
             MsgBox(sEx.Message)
         Catch ex As Exception
@@ -174,6 +179,8 @@ Public Class frmMain
                 conn.Close()
             End If
             rda.Dispose()
+            ' A database left without its tables is removed, so the next start pulls it again.
+            If pulling Then System.IO.File.Delete(strLocalDB)
         End Try
 
     End Sub

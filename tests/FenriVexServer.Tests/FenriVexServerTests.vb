@@ -55,7 +55,8 @@ Public Class FenriVexServerTests
     <Fact>
     Public Sub DeviceUploadOverSoapStoresEachProspectAndTheListHoldsThem()
         Dim first As String = Unique("P")
-        Dim doc As String = "<Prospects>" & ProspectXml(-1, first, "Zed") & ProspectXml(-2, first, "Able") & "</Prospects>"
+        ' The second leaves out the elements it has no value for.
+        Dim doc As String = "<Prospects>" & ProspectXml(-1, first, "Zed") & ProspectXml(-2, first, "Able").Replace("<Apartment></Apartment>", "").Replace("<MiddleInitial>Q</MiddleInitial>", "") & "</Prospects>"
         Assert.True(New Server.MZ_WS().AddProspects(doc))
 
         Dim names As New List(Of String)
