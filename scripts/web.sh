@@ -27,6 +27,15 @@ http {
   access_log off;
   client_max_body_size 20m;
   fastcgi_read_timeout 120s;
+  # Mono's FastCGI host now and then ends a request with no answer, before the page has run (a
+  # thread abort left over from an earlier Response.Redirect on the same thread); nginx then
+  # hands the request to it again, up to three times.
+  upstream mono {
+    server 127.0.0.1:9000 max_fails=0;
+    server 127.0.0.1:9000 max_fails=0;
+    server 127.0.0.1:9000 max_fails=0;
+    server 127.0.0.1:9000 max_fails=0;
+  }
   server {
     listen 127.0.0.1:80;
     server_name localhost;
@@ -36,7 +45,8 @@ http {
       fastcgi_param PATH_INFO "";
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
       fastcgi_index default.aspx;
-      fastcgi_pass 127.0.0.1:9000;
+      fastcgi_pass mono;
+      fastcgi_next_upstream invalid_header non_idempotent;
     }
   }
 }
