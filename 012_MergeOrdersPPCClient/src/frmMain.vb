@@ -29,7 +29,8 @@ Public Class frmMain
     Dim selectedOrderIndex As Integer = 0
 
     Private Sub mnuMainSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainSync.Click
-        SyncDB()
+        ' A database that a failed first start left out is made and synchronized.
+        If File.Exists(strLocalDB) Then SyncDB() Else InitializeDB()
         ' Rebinds after syncing so downloaded orders and items are shown.
         BindViewOrdersFields()
     End Sub
@@ -39,6 +40,8 @@ Public Class frmMain
     End Sub
 
     Private Sub BindViewOrdersFields()
+        ' Without a database (its first synchronization failed) there is nothing to show.
+        If Not File.Exists(strLocalDB) Then Exit Sub
         Dim Conn As SqlCeConnection = New SqlCeConnection(strLocalConn)
         Conn.Open()
 
@@ -129,7 +132,7 @@ Public Class frmMain
 
             Catch ex As SqlCeException
                 MsgBox(ex.Message)
-                ' The half-made database is removed, so the next start sets it up again.
+                ' The half-made database is removed, so Sync Data or the next start sets it up again.
                 File.Delete(strLocalDB)
             Finally
                 repl.Dispose()
@@ -153,6 +156,8 @@ Public Class frmMain
     End Sub
 
     Private Sub BindAddOrderFields()
+        ' Without a database (its first synchronization failed) there is nothing to show.
+        If Not File.Exists(strLocalDB) Then Exit Sub
         Dim Conn As SqlCeConnection
         Conn = New SqlCeConnection(strLocalConn)
         Conn.Open()

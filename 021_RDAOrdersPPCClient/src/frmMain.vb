@@ -24,7 +24,8 @@ Public Class frmMain
 
     Private Sub mnuMainSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMainSync.Click
 
-        SyncDB()
+        ' A database that a failed sync removed is made and pulled again.
+        If System.IO.File.Exists(strLocalDB) Then SyncDB() Else InitializeDB()
         BindViewOrdersFields()
 
     End Sub
@@ -37,6 +38,8 @@ Public Class frmMain
 
     Private Sub BindViewOrdersFields()
 
+        ' Without a database (not made, or removed by a sync that failed) there is nothing to show.
+        If Not System.IO.File.Exists(strLocalDB) Then Exit Sub
         Dim conn As New SqlServerCe.SqlCeConnection(strLocalConn)
         conn.Open()
         'get order cboOrders data
@@ -179,7 +182,7 @@ Public Class frmMain
                 conn.Close()
             End If
             rda.Dispose()
-            ' A database left without its tables is removed, so the next start pulls it again.
+            ' A database left without its tables is removed, so Sync Data or the next start pulls it again.
             If pulling Then System.IO.File.Delete(strLocalDB)
         End Try
 
@@ -187,6 +190,8 @@ Public Class frmMain
 
     Private Sub BindAddOrderFields()
 
+        ' Without a database (not made, or removed by a sync that failed) there is nothing to show.
+        If Not System.IO.File.Exists(strLocalDB) Then Exit Sub
         Dim conn As New SqlServerCe.SqlCeConnection(strLocalConn)
         conn.Open()
         Dim strSQL As String = "Select Id, ProductName from Products"

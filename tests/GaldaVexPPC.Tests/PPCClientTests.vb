@@ -90,8 +90,10 @@ Public Class PPCClientTests
         Dim details As Form = Application.OpenForms.OfType(Of frmSampleDetails)().Single()
         Assert.Equal("details " & Tag, Ctl(details, "txtNotes").Text)
         Click(details, "cmdClose_Click")
-        ' The details form is done with; the water source shows again in a form of its own.
+        ' The details form and the one that opened it are done with; the water source shows
+        ' again in a form of its own.
         Assert.True(details.IsDisposed)
+        Assert.True(list.IsDisposed)
         For Each f As Form In Application.OpenForms.OfType(Of frmWaterSource)().ToArray()
             f.Close()
         Next

@@ -92,28 +92,26 @@ Public Class OrdersClientTests
         End Try
     End Sub
 
-    ' A first start whose sync fails (the server's database misnamed) is set up again by the
-    ' next start.
+    ' A first start whose sync fails (the server's database misnamed) shows why and goes on, and
+    ' Sync Data sets it up once the server answers.
     <Theory>
     <InlineData("MergeOrdersPPCClient", "MergeOrders.sdf", ">Orders</PUBLISHER_DATABASE>", ">NoOrders</PUBLISHER_DATABASE>")>
     <InlineData("RDAOrdersPPCClient", "RDAOrders.sdf", "Initial Catalog=Orders;", "Initial Catalog=NoOrders;")>
-    Public Sub FirstStartThatCannotSyncIsSetUpByTheNext(ByVal client As String, ByVal db As String, ByVal name As String, ByVal wrong As String)
+    Public Sub FirstStartThatCannotSyncIsSetUpBySyncData(ByVal client As String, ByVal db As String, ByVal name As String, ByVal wrong As String)
         Dim config As String = "/Program Files/" & client & "/config.xml"
         Start(client).Close()
         File.WriteAllText(config, File.ReadAllText(config).Replace(name, wrong))
         File.Delete("/Program Files/" & client & "/" & db)
         Dim first As Form = CType(Activator.CreateInstance(Type.GetType(client & ".frmMain, " & client)), Form)
         Try
-            Click(first, "frmMain_Load")
-        Catch ex As Reflection.TargetInvocationException
-        End Try
-        first.Close()
-        File.WriteAllText(config, File.ReadAllText(config).Replace(wrong, name))
-        Dim form As Form = Open(client)
-        Try
-            Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM Orders")), OrderIds(form).Count)
+            Assert.NotEmpty(Click(first, "frmMain_Load"))
+            CType(Ctl(first, "tabMain"), TabControl).SelectedIndex = 1
+            Click(first, "tabMain_SelectedIndexChanged")
+            File.WriteAllText(config, File.ReadAllText(config).Replace(wrong, name))
+            Click(first, "mnuMainSync_Click")
+            Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM Orders")), OrderIds(first).Count)
         Finally
-            form.Close()
+            first.Close()
         End Try
     End Sub
 

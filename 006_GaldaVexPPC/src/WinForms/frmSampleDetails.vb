@@ -77,13 +77,14 @@ Public Class frmSampleDetails
 
     ''' <summary>
     ''' This opens a fresh screen for the same water source and passes this form as its caller,
-    ''' then closes this one.
+    ''' then closes this one and the screen that opened it.
     ''' </summary>
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Cursor.Current = Cursors.WaitCursor
         Dim frmNext As frmWaterSource
         frmNext = New frmWaterSource(Me, currentWaterSourceId)
         frmNext.Show()
+        firstForm.Close()
         Me.Close()
     End Sub
 
@@ -108,6 +109,7 @@ Public Class frmSampleDetails
         Dim frmNext As frmWaterSource
         frmNext = New frmWaterSource(Me, currentWaterSourceId)
         frmNext.Show()
+        firstForm.Close()
         Me.Close()
     End Sub
 
