@@ -4,23 +4,23 @@ namespace PrtSystemInput
     public class HTTPRequest
     {
         public void SetupRequest(string http_input_stream){
-            string[] stringArray1, stringArray2;
+            string[] pairs, pieces;
             bool fValue;
             string outKey, outValue;
-            stringArray1 = http_input_stream.Split('&');
-            stringArray2 = http_input_stream.Split('=');
+            pairs = http_input_stream.Split('&');
+            pieces = http_input_stream.Split('=');
 
             fValue = false;
             outKey = "";
             outValue = "";
 
 
-            foreach(string s in stringArray1){
+            foreach(string s in pairs){
                 fValue = false;
-                stringArray2 = s.Split('=');
+                pieces = s.Split('=');
                 // Pieces alternate key then value: "a=1=b=2" gives a→1 and b→2, and a pair without
                 // '=' adds nothing.
-                foreach(string s2 in stringArray2){
+                foreach(string s2 in pieces){
                     if(!fValue){
                         outKey = System.Net.WebUtility.UrlDecode(s2.Trim());
                         fValue = true;
