@@ -24,8 +24,8 @@ namespace HelloWorld
 	
 	public void Page_Load()
 	{
-	  string firstname = (string) Request.Form("firstname");
-	  string lastname = (string) Request.Form("lastname");
+	  string firstname = Request.Form("firstname");
+	  string lastname = Request.Form("lastname");
 
 	  if (firstname == null)
 	  {
