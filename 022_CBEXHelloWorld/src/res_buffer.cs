@@ -16,10 +16,10 @@ namespace CB_EX_HelloWorld
 		public string GetStream() => s_all;
 		
 		public string ctlVal(string s_in, string s_ctlID) {
-			int a = s_in.IndexOf(s_ctlID, 0);
+			int index = s_in.IndexOf(s_ctlID, 0);
 			// Returns the match plus one extra character; throws if fewer than that remain after
 			// the match.
-			if (a != -1) return s_in.Substring(a, s_ctlID.Length + 1);
+			if (index != -1) return s_in.Substring(index, s_ctlID.Length + 1);
 			else return null;
 		}
 		
