@@ -31,8 +31,8 @@ namespace CB_EX_signup {
 
 			// The folder comes from this assembly's Location, so Signup_CB.dll must be deployed
 			// next to it.
-			string inputAssemblyName = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
-			string otherAssemblyPath = inputAssemblyName + @"\Signup_CB.dll";
+			string assemblyFolder = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
+			string otherAssemblyPath = assemblyFolder + @"\Signup_CB.dll";
 			// The library is loaded and its type resolved on every render. A missing file or type
 			// name throws here, before any HTML is written.
 			Assembly asm = Assembly.LoadFrom(otherAssemblyPath);
@@ -50,9 +50,9 @@ namespace CB_EX_signup {
 			parameters[0] = Response.GetCtlContainer();
 			// OnInit must run before Page_Load so the library holds the controls before its page
 			// logic uses them. The only argument is the container list.
-			object result2 = OnInitFunc.Invoke(Signup_CBObj, parameters);
+			object result = OnInitFunc.Invoke(Signup_CBObj, parameters);
 			// Page_Load is called with no arguments, so it must take no parameters.
-			result2 = Page_Load.Invoke(Signup_CBObj, null);
+			result = Page_Load.Invoke(Signup_CBObj, null);
 
 // check_entry stops the submit when it returns false: last name and first name are required. The
 // middle initial is accepted when it is empty or compares between A–Z or a–z.

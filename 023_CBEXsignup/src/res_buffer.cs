@@ -7,9 +7,9 @@ namespace CB_EX_signup {
 		public void Write(string s) => s_all += s;
 		public string GetStream() => s_all;
 		public string ctlVal(string s_in, string s_ctlID) {
-			int a = s_in.IndexOf(s_ctlID, 0);
+			int index = s_in.IndexOf(s_ctlID, 0);
 			// Returns the id plus the one character after it; null when the id is absent.
-			if (a != -1) return s_in.Substring(a, s_ctlID.Length + 1);
+			if (index != -1) return s_in.Substring(index, s_ctlID.Length + 1);
 			else return null;
 		}
 		public void Advise(string s_ctl, object o) => ctlContainer.Add(o);
