@@ -38,8 +38,8 @@ namespace CB_EX_%%PWH_PAGE%%
 		public string GetStream() => s_all;
 
 		public string ctlVal(string s_in, string s_ctlID) {
-			int a = s_in.IndexOf(s_ctlID, 0);
-			if (a != -1) return s_in.Substring(a, s_ctlID.Length + 1);
+			int index = s_in.IndexOf(s_ctlID, 0);
+			if (index != -1) return s_in.Substring(index, s_ctlID.Length + 1);
 			else return null;
 		}
 
