@@ -291,16 +291,14 @@ namespace pwhcomp
 			// to handle HTML Controls.
 			public string HandleControlBuilderTag(string cd_txt){ 
 				comp_control r = new comp_control();
-				string genCode = r.HandleControlBuilderTag(cd_txt);
-				return(genCode);
+				return(r.HandleControlBuilderTag(cd_txt));
 			}
 
 			// This method calls runtime PWH Control helper service in comp_controls class 
 			// to handle HTML Controls.
 			public string HandlePWHTag(string cd_txt){ 
 				comp_control c = new comp_control();
-				string genCode = c.compiler_generatecode(cd_txt);
-				return(genCode);
+				return(c.compiler_generatecode(cd_txt));
 			}
 		}
 		// End of definition of Code Helper Class

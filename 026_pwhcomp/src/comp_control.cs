@@ -19,9 +19,7 @@ namespace pwhcomp
 			int start_attr = index + 1;
 			int end_attr = cd_txt.IndexOf(">", start_attr);
 			bool eob = false;
-			int bstart = (int)start_attr;
-			int bend = (int)end_attr;
-			string attrs = cd_txt.Substring(bstart, bend-bstart);
+			string attrs = cd_txt.Substring(start_attr, end_attr-start_attr);
 			NameValueCollection attrbutes = new NameValueCollection();
 			// Splitting on spaces means a quoted value that contains a space breaks into separate
 			// tokens.
@@ -79,9 +77,7 @@ namespace pwhcomp
 			int start_attr = index + 1;
 			int end_attr = cd_txt.IndexOf(">", start_attr);
 			bool eob = false;
-			int bstart = (int)start_attr;
-			int bend = (int)end_attr;
-			string attrs = cd_txt.Substring(bstart, bend-bstart);
+			string attrs = cd_txt.Substring(start_attr, end_attr-start_attr);
 			NameValueCollection attrbutes = new NameValueCollection();
 			string[] attrlist = attrs.Split(' ');
 			string[] li = attrs.Split('=');
