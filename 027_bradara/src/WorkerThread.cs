@@ -107,7 +107,7 @@ namespace bradara
 
 				string phyloc = "";
 				string filename="";
-				int debugging = 3;
+				int methodLength = 3;
 	
                 string queryString ="";
 
@@ -121,7 +121,7 @@ namespace bradara
 					queryString = QueryStringProcess(buffer);
 					queryString = QueryPostStringReturnSingle(queryString, ProcessPost(buffer));
 					buffer = QueryStringCut(buffer);
-					debugging = 4;
+					methodLength = 4;
 
 				};
 				if(buffer.Substring(0,3) == "GET")
@@ -130,7 +130,7 @@ namespace bradara
 					queryString = QueryStringProcess(buffer);
 					// returns the buffer back to us without the query string
 					buffer = QueryStringCut(buffer);
-					debugging = 3;
+					methodLength = 3;
 				};
 
 				index = buffer.IndexOf("HTTP",1);
@@ -163,7 +163,7 @@ namespace bradara
                     staticfile = true;
 
 				// should be a GET Request for a file
-				phyloc = phyloc.Substring(phyloc.IndexOf("/"),phyloc.LastIndexOf("/")-debugging);
+				phyloc = phyloc.Substring(phyloc.IndexOf("/"),phyloc.LastIndexOf("/")-methodLength);
 
 				// This is important - it's reversing the slashes.
 				phyloc = phyloc.Replace("/","\\");
@@ -191,12 +191,12 @@ namespace bradara
 				}
 				else
 				{
-					string directory = "";
+					string pagename = "";
                     int sep = filename.IndexOf(".pwh");
-                    directory = filename.Substring(0,sep);
+                    pagename = filename.Substring(0,sep);
 
-					string classLocation = @loc+"\\"+@phyloc.Remove(0,1)+"CB_EX_"+@directory+".dll";
-					string namespacetry = "CB_EX_"+directory;
+					string classLocation = @loc+"\\"+@phyloc.Remove(0,1)+"CB_EX_"+@pagename+".dll";
+					string namespacetry = "CB_EX_"+pagename;
 					if(!IsInsideFolder(loc, classLocation))
 						throw new UnauthorizedAccessException();
 					Assembly asm = null;
@@ -217,12 +217,12 @@ namespace bradara
 						methInfoParams[0] = queryString;
 						// passing the entire http request as the second parameter to the Init function
 						methInfoParams[1] = buffer;
-						Object arrayofbytes = methInfo.Invoke(o,methInfoParams);
+						Object pageText = methInfo.Invoke(o,methInfoParams);
 						// Needs to read the bytes that were returned from the Init function and displays them in the browser window
 						// by sending them to the Send to Browser Functions.
 						// need to convert it ot a byte array.
                         //UTF8 handling of the buffer to buf (string to bytearray) conversion
-						byte[] buf = System.Text.Encoding.UTF8.GetBytes(arrayofbytes.ToString());
+						byte[] buf = System.Text.Encoding.UTF8.GetBytes(pageText.ToString());
                         SendToBrowser(httpver,resourceObj.getMimeType(),buf.Length,"200 OK",buf);
 
 					}
