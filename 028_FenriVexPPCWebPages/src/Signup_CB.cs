@@ -96,8 +96,8 @@ namespace FenriVex.PPC.WebPages
 				date_time_created = DateTime.Now;
 
 				// MZ_BusObjects.dll is looked up in the same directory as this assembly.
-				string Ex = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
-				string dllpath = Ex+ "\\MZ_BusObjects.dll";
+				string dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
+				string dllpath = dir+ "\\MZ_BusObjects.dll";
 				System.Reflection.Assembly assembly = System.Reflection.Assembly.LoadFrom (dllpath);
 				System.Type _classtype = assembly.GetType("FenriVex.PPC.BusinessObjects.MZ_Util");
 				object _classobject = Activator.CreateInstance(_classtype);
