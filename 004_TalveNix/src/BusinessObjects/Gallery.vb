@@ -94,21 +94,21 @@ Namespace BusinessObjects
         End Sub
 
         Public Function GetGalleryList() As ArrayList
-            Dim sw As ArrayList = New ArrayList()
+            Dim list As ArrayList = New ArrayList()
             Dim query As String
             query = "SELECT Id FROM Gallery ORDER BY Number"
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query)
 
             If (ds.Tables(0).Rows.Count = 0) Then
-                Return sw
+                Return list
             End If
 
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim getSurvey As Gallery = New Gallery(CInt(dr("Id")))
-                sw.Add(getSurvey)
+                Dim gallery As Gallery = New Gallery(CInt(dr("Id")))
+                list.Add(gallery)
             Next
-            Return sw
+            Return list
         End Function
 
         Public Function Save() As Boolean

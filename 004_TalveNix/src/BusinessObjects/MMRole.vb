@@ -58,20 +58,20 @@ Namespace BusinessObjects
         End Sub
 
         Public Function GetRoleList() As ArrayList
-            Dim sw As ArrayList = New ArrayList()
+            Dim list As ArrayList = New ArrayList()
             Dim query As String
             query = "SELECT * FROM MMRole"
             Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query)
 
             If (ds.Tables(0).Rows.Count = 0) Then
-                Return sw
+                Return list
             End If
 
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim getSurvey As MMRole = New MMRole(CInt(dr("Id")))
-                sw.Add(getSurvey)
+                Dim role As MMRole = New MMRole(CInt(dr("Id")))
+                list.Add(role)
             Next
-            Return sw
+            Return list
         End Function
 
         Public Function Save() As Boolean

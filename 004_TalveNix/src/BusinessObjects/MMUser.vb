@@ -121,20 +121,20 @@ Namespace BusinessObjects
         End Sub
 
         Public Function GetUserList() As ArrayList
-            Dim sw As ArrayList = New ArrayList()
+            Dim list As ArrayList = New ArrayList()
             Dim query As String
             query = "SELECT * FROM MMUser"
             Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query)
 
             If (ds.Tables(0).Rows.Count = 0) Then
-                Return sw
+                Return list
             End If
 
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim getSurvey As MMUser = New MMUser(CInt(dr("Id")))
-                sw.Add(getSurvey)
+                Dim user As MMUser = New MMUser(CInt(dr("Id")))
+                list.Add(user)
             Next
-            Return sw
+            Return list
         End Function
 
         Public Function Save() As Boolean
@@ -161,7 +161,6 @@ Namespace BusinessObjects
             End Try
         End Function
         Public Function Login(ByVal username As String, ByVal password As String) As Integer
-            Dim sw As ArrayList = New ArrayList()
             Dim query As String = "SELECT Id, Password FROM MMUser WHERE Username=@Username"
             Dim ds As DataSet = SqlHelper.ExecuteDataset(DataConnHelper.getStrConn(), CommandType.Text, query, New SqlParameter("@Username", username & ""))
             If (ds.Tables(0).Rows.Count = 0) OrElse Not VerifyPassword(TryCast(ds.Tables(0).Rows(0)("Password"), String), password & "") Then
