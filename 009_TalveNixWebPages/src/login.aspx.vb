@@ -98,8 +98,6 @@ Public Class login
                 ' Path "/" sends the cookie to every page on the host, not just this folder.
                 Response.Cookies(cName).Value = encTicket
                 Response.Cookies(cName).Path = "/"
-
-                Response.Cookies(cName).Path = "/"
                 ' The cookie lifetime matches the ticket's one-hour expiry.
                 Response.Cookies(cName).Expires = DateTime.Now.AddHours(1)
                 ' Only a local address is followed. Anything else sends the user to the
