@@ -33,10 +33,10 @@ Public NotInheritable Class SqlCEHelper
 
         ' The argument is a full connection string, not a path. Callers check DBExists first
         ' because creating over an existing file fails.
+        ' Create an instance of the Engine
         Dim engine As New System.Data.SqlServerCe.SqlCeEngine(db)
         Try
 
-            ' Create an instance of the Engine
             engine.CreateDatabase()
             engine.Dispose()
         Catch e As SqlCeException
