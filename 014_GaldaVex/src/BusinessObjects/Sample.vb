@@ -116,8 +116,8 @@ Public Class Sample
 
     End Sub
 
-    Public Sub New(ByVal visitId As Integer)
-        mid = visitId
+    Public Sub New(ByVal id As Integer)
+        mid = id
         'get data from database
         Dim SQLCommand As String
         SQLCommand = "SELECT * FROM Sample WHERE Id=" & mid
