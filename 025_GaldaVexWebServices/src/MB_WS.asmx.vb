@@ -68,7 +68,6 @@ Public Class MB_WS
         Dim xmlDoc As XmlDocument
         Dim waterSource As New WaterSource
         Dim waterSourceList As ArrayList = waterSource.GetWaterSourceList()
-        Dim xmlString As String
         xmlDoc = New XmlDocument
         Dim dataFileName As String = Server.MapPath("/MB_WebServices/watersources.xml")
         xmlDoc.Load(dataFileName)
@@ -107,9 +106,8 @@ Public Class MB_WS
                 AddElement(xmlDoc, objSampleNode, item, "Notes", sample.Notes)
             Next
         Next
-        xmlString = xmlDoc.InnerXml
 
-        Return xmlString
+        Return xmlDoc.InnerXml
 
     End Function
 
