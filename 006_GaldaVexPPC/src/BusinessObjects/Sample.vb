@@ -114,13 +114,13 @@ Public Class Sample
 
     End Sub
 
-    Sub New(ByVal visitId As Integer)
+    Sub New(ByVal sampleId As Integer)
         Dim ds As DataSet
         Dim row As DataRow
         Dim u As New Util()
         Dim strSQL As String
 
-        mid = visitId
+        mid = sampleId
         strSQL = "SELECT * FROM Sample WHERE Id=" & mid
 
 
