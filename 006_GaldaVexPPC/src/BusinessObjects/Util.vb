@@ -76,14 +76,12 @@ Public Class Util
     End Function
 
     Public Function CleanDatabase() As Boolean
-        Dim ret As Boolean
         Dim strSQL As String = "DELETE FROM SAMPLE"
         SqlCEHelper.ExecuteCommand(Me.GetStrConn, strSQL)
 
         strSQL = "DELETE FROM WaterSource"
         SqlCEHelper.ExecuteCommand(Me.GetStrConn, strSQL)
-        ret = True
-        Return ret
+        Return True
     End Function
 
     Public Function Login(ByVal username As String, ByVal pwd As String) As Boolean

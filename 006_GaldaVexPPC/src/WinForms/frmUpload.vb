@@ -40,7 +40,7 @@ Public Class frmUpload
 
         'fill list box
         arrSamples = s.GetNewSamples
-        lstNewSamples.DataSource = CType(arrSamples, ArrayList)
+        lstNewSamples.DataSource = arrSamples
         lstNewSamples.ValueMember = "Id"
         lstNewSamples.DisplayMember = "DisplayName"
 
