@@ -128,12 +128,12 @@ Public Class Sample
     ''' Loads one sample by id. If no row matches, every field except the id keeps its default
     ''' value, so the measurements read "0" and the notes read "".
     ''' </summary>
-    Public Sub New(ByVal visitId As Integer)
+    Public Sub New(ByVal sampleId As Integer)
         Dim query As String
         Dim ds As DataSet
         Dim dr As DataRow
         Dim util As New Util()
-        mid = visitId
+        mid = sampleId
         query = "SELECT * FROM Sample WHERE Id=" & mid
         ds = SqlHelper.ExecuteDataset(util.GetStrConn, CommandType.Text, query)
         If ds.Tables(0).Rows.Count = 0 Then
@@ -217,19 +217,19 @@ Public Class Sample
         Dim ds As DataSet
         Dim dr As DataRow
         Dim util As New Util()
-        Dim sourceList As New ArrayList
+        Dim sampleList As New ArrayList
         query = "SELECT * FROM Sample where WaterSourceId=" & waterSourceId
         ds = SqlHelper.ExecuteDataset(util.GetStrConn, CommandType.Text, query)
         If ds.Tables(0).Rows.Count = 0 Then
-            Return sourceList
+            Return sampleList
         Else
             ' Each row's Id is passed to New(Integer), which reads the full sample and its water
             ' source name again.
             For Each dr In ds.Tables(0).Rows
                 Dim s As New Sample(dr("Id"))
-                sourceList.Add(s)
+                sampleList.Add(s)
             Next
-            Return sourceList
+            Return sampleList
         End If
     End Function
 

@@ -119,10 +119,10 @@ Public Class frmWaterSource
 
     Private Sub cmdViewDetails_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdViewDetails.Click
         Cursor.Current = Cursors.WaitCursor
-        Dim ws As Integer = cboWaterSources.SelectedValue
-        Dim sample As Integer = lstSamples.SelectedValue
+        Dim iWsId As Integer = cboWaterSources.SelectedValue
+        Dim iSampleId As Integer = lstSamples.SelectedValue
         Dim frm As Windows.Forms.Form
-        frm = New frmSampleDetails(Me, ws, sample)
+        frm = New frmSampleDetails(Me, iWsId, iSampleId)
         frm.Show()
     End Sub
 End Class
