@@ -22,7 +22,6 @@ Public Class frmMain
 
     Private Const strLocalDB As String = "\Program Files\MergeOrdersPPCClient\MergeOrders.sdf"
     Private Const strLocalConn As String = "Data Source=\Program Files\MergeOrdersPPCClient\MergeOrders.sdf" & _
-                "" & _
                 ";password=test"
     Dim initialized As Boolean = False
     Dim bindingFields As Boolean = False
