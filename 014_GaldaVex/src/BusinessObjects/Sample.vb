@@ -116,8 +116,8 @@ Public Class Sample
 
     End Sub
 
-    Public Sub New(ByVal id As Integer)
-        mid = id
+    Public Sub New(ByVal sampleId As Integer)
+        mid = sampleId
         'get data from database
         Dim SQLCommand As String
         SQLCommand = "SELECT * FROM Sample WHERE Id=" & mid
