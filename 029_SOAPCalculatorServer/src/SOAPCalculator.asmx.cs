@@ -89,8 +89,6 @@ namespace SOAPCalculatorServer
 		{
 			double SLEEP_SECONDS = 30;
 
-			DateTime DateTimeNow = Microsoft.VisualBasic.DateAndTime.Now;
-
 			// Blocks the request thread for 30000 ms.
 			System.Threading.Thread.Sleep(checked((int)Math.Round(SLEEP_SECONDS * 1000)));
 			// Result is (a + b) * a, so 2 and 3 give 10. It is overflow-checked like the other
