@@ -81,12 +81,12 @@ Public Class edit_ws
                     'Save file, under a name of its own, so that another water source's image of
                     'the same name does not replace it
                     filename = Guid.NewGuid().ToString("N") & "_" & filename
-                    Dim filePath As Object
+                    Dim filePath As String
                     filePath = Me.Server.MapPath("uploadimages") & "\\" & filename
-                    Me.fileImage.PostedFile.SaveAs(CStr(filePath))
+                    Me.fileImage.PostedFile.SaveAs(filePath)
 
                     'Store to DB
-                    Dim fs As New FileStream(CType(filePath, String), FileMode.OpenOrCreate)
+                    Dim fs As New FileStream(filePath, FileMode.OpenOrCreate)
                     ReDim fileBytes(CType(fs.Length, Integer) - 1)
                     fs.Read(fileBytes, 0, CType(fs.Length, Integer))
                     fs.Close()
